@@ -1,0 +1,124 @@
+Imports System.Diagnostics
+Imports System.IO
+Imports System.Linq.Expressions
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Reflection
+Imports System.Threading
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Runs the controls on one UI thread with a message loop, as a host program does, and starts
+''' the stand-in news server on a copy of its data folder.
+''' </summary>
+Public Module TestHost
+    Private oUI As Control
+    Private oServer As Process
+    Public strDataDir As String
+    Public strUrl As String
+
+    Private Sub Start()
+        If oUI IsNot Nothing Then Exit Sub
+        Dim oReady As New ManualResetEvent(False)
+        Dim oThread As New Thread(Sub()
+                                      oUI = New Control()
+                                      oUI.CreateControl()
+                                      Dim h = oUI.Handle
+                                      oReady.Set()
+                                      Application.Run()
+                                  End Sub)
+        oThread.IsBackground = True
+        oThread.SetApartmentState(ApartmentState.STA)
+        oThread.Start()
+        oReady.WaitOne()
+
+        Dim strRoot As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", ".."))
+        strDataDir = Path.Combine(Path.GetTempPath(), "newsdata-" & Guid.NewGuid().ToString("N"))
+        CopyFolder(Path.Combine(strRoot, "stubs", "NewsServer", "data"), strDataDir)
+        Dim oListener As New TcpListener(IPAddress.Loopback, 0)
+        oListener.Start()
+        Dim intPort As Integer = CType(oListener.LocalEndpoint, IPEndPoint).Port
+        oListener.Stop()
+        oServer = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "NewsServer.exe") & """ " & intPort & " """ & strDataDir & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        oServer.StandardOutput.ReadLine()
+        AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() oServer.Kill()
+        AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() oServer.Kill()
+        strUrl = "http://127.0.0.1:" & intPort & "/"
+    End Sub
+
+    Private Sub CopyFolder(ByVal strFrom As String, ByVal strTo As String)
+        Directory.CreateDirectory(strTo)
+        For Each strFile As String In Directory.GetFiles(strFrom)
+            File.Copy(strFile, Path.Combine(strTo, Path.GetFileName(strFile)))
+        Next
+        For Each strDir As String In Directory.GetDirectories(strFrom)
+            CopyFolder(strDir, Path.Combine(strTo, Path.GetFileName(strDir)))
+        Next
+    End Sub
+
+    Public Function Run(Of T)(ByVal f As Func(Of T)) As T
+        Start()
+        Return CType(oUI.Invoke(f), T)
+    End Function
+
+    Public Sub Run(ByVal a As Action)
+        Start()
+        oUI.Invoke(a)
+    End Sub
+
+    ''' <summary>
+    ''' Waits, letting the UI thread work, until the condition holds on the UI thread.
+    ''' </summary>
+    Public Function WaitFor(ByVal f As Func(Of Boolean), Optional ByVal intMs As Integer = 20000) As Boolean
+        Dim dtEnd As Date = Now.AddMilliseconds(intMs)
+        While Now < dtEnd
+            If Run(f) Then Return True
+            Thread.Sleep(100)
+        End While
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' A shown form holding a new control, set up by the test and then loaded; its events are
+    ''' written into the log.
+    ''' </summary>
+    Public Function NewNews(ByVal oLog As List(Of String), Optional ByVal oSetup As Action(Of wcNews) = Nothing, Optional ByVal bLoad As Boolean = True) As wcNews
+        Return Run(Function()
+                       Dim oForm As New Form With {.Width = 1200, .Height = 700}
+                       Dim oNews As New wcNews With {.Dock = DockStyle.Fill, .URL = strUrl, .UserId = "u1"}
+                       For Each oEvent As EventInfo In GetType(wcNews).GetEvents(BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.DeclaredOnly)
+                           Dim arrParam = oEvent.EventHandlerType.GetMethod("Invoke").GetParameters().Select(Function(p) Expression.Parameter(p.ParameterType, p.Name)).ToArray()
+                           Dim oBody = Expression.Call(Expression.Constant(New EventLog With {.oLog = oLog, .strName = oEvent.Name}), GetType(EventLog).GetMethod("Add"),
+                               Expression.NewArrayInit(GetType(Object), arrParam.Select(Function(p) CType(Expression.Convert(p, GetType(Object)), Expression))))
+                           oEvent.AddEventHandler(oNews, Expression.Lambda(oEvent.EventHandlerType, oBody, arrParam).Compile())
+                       Next
+                       If oSetup IsNot Nothing Then oSetup(oNews)
+                       oForm.Controls.Add(oNews)
+                       oForm.Show()
+                       If bLoad Then oNews.LoadControl()
+                       Return oNews
+                   End Function)
+    End Function
+
+    Public Class EventLog
+        Public oLog As List(Of String)
+        Public strName As String
+        Public Sub Add(ByVal arrArgs As Object())
+            SyncLock oLog
+                oLog.Add(strName & "(" & String.Join(", ", arrArgs.Select(Function(o) If(o, "").ToString())) & ")")
+            End SyncLock
+        End Sub
+    End Class
+
+    Public Function Find(Of T As Control)(ByVal oNews As wcNews, ByVal strName As String) As T
+        Return CType(oNews.Controls.Find(strName, True)(0), T)
+    End Function
+
+    ''' <summary>
+    ''' Raises a control's event as Windows Forms does, through its protected On… method.
+    ''' </summary>
+    Public Sub Raise(ByVal oControl As Control, ByVal strMethod As String, ByVal e As EventArgs)
+        oControl.GetType().GetMethod(strMethod, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, New Type() {e.GetType()}, Nothing).Invoke(oControl, New Object() {e})
+    End Sub
+End Module
