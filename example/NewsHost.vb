@@ -14,6 +14,8 @@ Public Module NewsHost
     Private oNews As wcNews
 
     Public Sub Main(ByVal args As String())
+        ' The terminal runs in the en-GB culture, which the control's dates are written in.
+        Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
         Application.EnableVisualStyles()
         oForm = New Form With {.Text = "News", .Width = 1200, .Height = 700}
         oNews = New wcNews With {.Dock = DockStyle.Fill}
@@ -27,6 +29,7 @@ Public Module NewsHost
                 Expression.NewArrayInit(GetType(Object), arrParam.Select(Function(p) CType(Expression.Convert(p, GetType(Object)), Expression))))
             oEvent.AddEventHandler(oNews, Expression.Lambda(oEvent.EventHandlerType, oBody, arrParam).Compile())
         Next
+        AddHandler oNews.saveMsgBCS, Sub(oReadMsg As clsNewsIDList) oReadMsg.Save(oNews.XMLPath)
         oForm.Controls.Add(oNews)
         AddHandler oForm.Shown, AddressOf Form_Shown
         Application.Run(oForm)
@@ -34,9 +37,19 @@ Public Module NewsHost
 
     Private Sub Form_Shown(ByVal sender As Object, ByVal e As EventArgs)
         oNews.LoadControl()
-        If oNews.IsSupportBCS Then oNews.InitialBCS()
+        ' The broker list is asked for once the news list has come in (only one request runs at a time).
+        If oNews.IsSupportBCS AndAlso oNews.IsSupportTradLineOrderLog Then
+            oNews.InitialBCS()
+        ElseIf oNews.IsSupportBCS Then
+            AddHandler oNews.LoadComplete, AddressOf News_LoadComplete
+        End If
         Dim oReader As New Thread(AddressOf ReadInput) With {.IsBackground = True}
         oReader.Start()
+    End Sub
+
+    Private Sub News_LoadComplete(ByVal strSymbol As String, ByVal strStatus As String)
+        RemoveHandler oNews.LoadComplete, AddressOf News_LoadComplete
+        oNews.InitialBCS()
     End Sub
 
     Private Sub ReadInput()

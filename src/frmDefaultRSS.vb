@@ -74,8 +74,8 @@ Public Class frmDefaultRSS
     End Sub
 
     ''' <summary>
-    ''' An agency checks or unchecks all its feeds; a feed checks its agency, and the last feed
-    ''' unchecked unchecks it.
+    ''' An agency checks or unchecks all its feeds; checking a feed checks its agency. Unchecking a
+    ''' feed leaves the agency checked, so its group stays.
     ''' </summary>
     Private Sub TreeViewRSS_AfterCheck(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles TreeViewRSS.AfterCheck
         If bSetCheck Then
@@ -87,15 +87,8 @@ Public Class frmDefaultRSS
                 For Each oChild As TreeNode In e.Node.Nodes
                     oChild.Checked = e.Node.Checked
                 Next
-            Else
-                Dim bAnyChecked As Boolean = False
-                For Each oChild As TreeNode In e.Node.Parent.Nodes
-                    If oChild.Checked Then
-                        bAnyChecked = True
-                        Exit For
-                    End If
-                Next
-                e.Node.Parent.Checked = bAnyChecked
+            ElseIf e.Node.Checked Then
+                e.Node.Parent.Checked = True
             End If
         Catch ex As Exception
             DetectErrorMsg(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString & ", " & System.Reflection.MethodBase.GetCurrentMethod().ToString, ex, "")
@@ -125,7 +118,7 @@ Public Class frmDefaultRSS
     End Sub
 
     ''' <summary>
-    ''' Closing without OK adds nothing and puts the checks back, so the caller removes nothing.
+    ''' Closing without OK adds nothing and puts every check back as it was on opening.
     ''' </summary>
     Private Sub frmDefaultRSS_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Try

@@ -109,14 +109,14 @@ Partial Public Class wcNews
             End If
         End If
     End Sub
-    Private Sub frmSettingGroup_AddGroup(ByVal group As String)
+    Private Sub frmSettingGroup_AddGroup(ByVal group As String) Handles frmSettingGroup.AddGroup
         Try
             AddGroup(group)
         Catch ex As Exception
             DetectErrorMsg(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString & ", " & System.Reflection.MethodBase.GetCurrentMethod().ToString, ex, "")
         End Try
     End Sub
-    Private Sub frmSettingGroup_RemoveGroup(ByVal group As String)
+    Private Sub frmSettingGroup_RemoveGroup(ByVal group As String) Handles frmSettingGroup.RemoveGroup
         Try
             If TreeViewRSS.Nodes.ContainsKey(group) Then
                 Dim oRootTreeNode As TreeNode = TreeViewRSS.Nodes.Item(group)
@@ -358,7 +358,7 @@ Partial Public Class wcNews
             DetectErrorMsg(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString & ", " & System.Reflection.MethodBase.GetCurrentMethod().ToString, ex, "")
         End Try
     End Sub
-    Private Sub frmSetting_AddNewRSS(ByVal group As String, ByVal title As String, ByVal url As String)
+    Private Sub frmSetting_AddNewRSS(ByVal group As String, ByVal title As String, ByVal url As String) Handles frmSetting.AddNewRSS
         Try
             If oRSS IsNot Nothing Then
                 oRSS.AddNode(group, title, url)
@@ -368,7 +368,7 @@ Partial Public Class wcNews
             DetectErrorMsg(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString & ", " & System.Reflection.MethodBase.GetCurrentMethod().ToString, ex, "")
         End Try
     End Sub
-    Private Sub frmSetting_RemoveRSS(ByVal group As String, ByVal title As String)
+    Private Sub frmSetting_RemoveRSS(ByVal group As String, ByVal title As String) Handles frmSetting.RemoveRSS
         Try
             If TreeViewRSS.Nodes.ContainsKey(group) Then
                 TreeViewRSS.Nodes.Item(group).Nodes.RemoveByKey(title)
@@ -381,7 +381,7 @@ Partial Public Class wcNews
             DetectErrorMsg(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString & ", " & System.Reflection.MethodBase.GetCurrentMethod().ToString, ex, "")
         End Try
     End Sub
-    Private Sub frmSetting_RemoveAll()
+    Private Sub frmSetting_RemoveAll() Handles frmSetting.RemoveAll
         Try
             For Each MainTreeNode As TreeNode In TreeViewRSS.Nodes
                 MainTreeNode.Nodes.Clear()

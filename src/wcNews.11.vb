@@ -50,8 +50,8 @@ Partial Public Class wcNews
                 For Each tnParent As TreeNode In oForm.TreeViewRSS.Nodes
                     For Each tnChild As TreeNode In tnParent.Nodes
                         ' Groups unchecked in the dialog are removed from the main tree by key.
-                        ' Unchecked children are removed wherever their name appears under any
-                        ' group. Both checks sit inside the child loop, so a group with no
+                        ' Unchecked children are removed from the group of the same name. Both
+                        ' checks sit inside the child loop, so a group with no
                         ' children is not examined.
                         If tnParent.Checked = False Then
                             If TreeViewRSS.Nodes.ContainsKey(tnParent.Name) Then
@@ -60,8 +60,8 @@ Partial Public Class wcNews
                         End If
                         If tnChild.Checked = False Then
                             For Each _tnParent As TreeNode In TreeViewRSS.Nodes
-                                If _tnParent.Nodes.ContainsKey(tnChild.Name) Then
-                                    frmSettingGroup_RemoveGroup(tnChild.Name)
+                                If _tnParent.Name = tnParent.Name AndAlso _tnParent.Nodes.ContainsKey(tnChild.Name) Then
+                                    frmSetting_RemoveRSS(_tnParent.Name, tnChild.Name)
                                 End If
                             Next
                         End If

@@ -182,6 +182,7 @@ Partial Public Class wcNews
                 ' Up to 15 failed replies trigger a new request. After the 15th, the handler
                 ' returns before starting the worker, but Finally still runs.
                 If intGetWebServiceBrokerNewsNumber <= 15 Then
+                    FlagGetWs = True
                     GetWebService()
                 Else
                     Exit Sub

@@ -39,6 +39,14 @@ Partial Public Class wcNews
     End Sub
 
     ''' <summary>
+    ''' Mono leaves the page that becomes selected hidden when the selected page is removed (as
+    ''' LoadControl does in order log mode); Windows Forms shows it.
+    ''' </summary>
+    Private Sub TabControl1_ControlRemoved(ByVal sender As Object, ByVal e As ControlEventArgs) Handles TabControl1.ControlRemoved
+        If TabControl1.SelectedTab IsNot Nothing Then CType(TabControl1.SelectedTab, Control).Visible = True
+    End Sub
+
+    ''' <summary>
     ''' The RSS and columnist tabs start their work the first time they are selected.
     ''' </summary>
     Private Sub TabControl1_Selected(ByVal sender As Object, ByVal e As TabControlEventArgs) Handles TabControl1.Selected

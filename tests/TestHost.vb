@@ -22,6 +22,7 @@ Public Module TestHost
         If oUI IsNot Nothing Then Exit Sub
         Dim oReady As New ManualResetEvent(False)
         Dim oThread As New Thread(Sub()
+                                      Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
                                       oUI = New Control()
                                       oUI.CreateControl()
                                       Dim h = oUI.Handle
