@@ -72,7 +72,6 @@ Public Class clsAddSourceToTreeView
                         Case "SOURCE"
                             If Not clsNode.dictSourceName.ContainsKey(strCode) Then
                                 clsNode.dictSourceName.Add(strCode, strEng)
-                                ModuleNews.frmOptionsNews.TreeView_source_Customize.Nodes.Add(strCode, strEng)
                             End If
                         Case "SECTOR"
                             AddNode(ModuleNews.frmOptionsNews.TreeView_sector_th, strGroup, strCode, strThai)
@@ -90,6 +89,8 @@ Public Class clsAddSourceToTreeView
                     End Select
                 Next
             Next
+            ' The source tree shows the sources NewsSource allows (all when it is empty).
+            RefNews.oSource.CheckShowTreeviewSource(ModuleNews.frmOptionsNews.TreeView_source_Customize, RefNews.NewsSource)
             ' Groups are shown open, so ticked codes are seen without expanding them.
             With ModuleNews.frmOptionsNews
                 .TreeView_sector_th.ExpandAll()

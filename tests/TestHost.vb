@@ -112,6 +112,33 @@ Public Module TestHost
         End Sub
     End Class
 
+    ''' <summary>
+    ''' Runs an action on the UI thread and waits until the control has loaded a list again.
+    ''' </summary>
+    Public Sub Reload(ByVal oLog As List(Of String), ByVal a As Action)
+        Dim intCount As Integer = Count(oLog, "LoadComplete(")
+        Run(a)
+        Assert.True(WaitFor(Function() Count(oLog, "LoadComplete(") > intCount), "no reload")
+        Thread.Sleep(200)
+    End Sub
+
+    Public Function Count(ByVal oLog As List(Of String), ByVal strStart As String) As Integer
+        SyncLock oLog
+            Return oLog.Where(Function(x) x.StartsWith(strStart)).Count()
+        End SyncLock
+    End Function
+
+    ''' <summary>
+    ''' A live news broadcast message ("NH") with the given fields.
+    ''' </summary>
+    Public Function NewsMsg(ByVal strTime As String, ByVal strHeadline As String, ByVal strSource As String, ByVal strSymbol As String, ByVal strSector As String, ByVal strCategory As String, Optional ByVal strBullet As String = "1") As String
+        Return String.Join("#", {"NH", Now.ToString("yyyy-MM-dd") & " " & strTime, strHeadline, strSource, strSymbol, strSector, strCategory & ";;;;", strBullet, "P", "S", "E", "N", "T1", "N1", "", "", "SUB1"})
+    End Function
+
+    Public Function Rows(ByVal lv As ListView) As List(Of String)
+        Return Run(Function() lv.Items.Cast(Of ListViewItem).Select(Function(i) If(i.SubItems.Count > 1, i.SubItems(1).Text, "")).ToList())
+    End Function
+
     Public Function Find(Of T As Control)(ByVal oNews As wcNews, ByVal strName As String) As T
         Return CType(oNews.Controls.Find(strName, True)(0), T)
     End Function
