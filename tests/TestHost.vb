@@ -15,7 +15,17 @@ Imports System.Threading
 Public Module TestHost
     Private oUI As Control
     Private oServer As Process
-    Public strDataDir As String
+    Private m_strDataDir As String
+
+    ''' <summary>
+    ''' The server's data folder, a copy the tests may edit.
+    ''' </summary>
+    Public ReadOnly Property strDataDir As String
+        Get
+            Start()
+            Return m_strDataDir
+        End Get
+    End Property
     Public strUrl As String
 
     Private Sub Start()
@@ -35,8 +45,8 @@ Public Module TestHost
         oReady.WaitOne()
 
         Dim strRoot As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", ".."))
-        strDataDir = Path.Combine(Path.GetTempPath(), "newsdata-" & Guid.NewGuid().ToString("N"))
-        CopyFolder(Path.Combine(strRoot, "stubs", "NewsServer", "data"), strDataDir)
+        m_strDataDir = Path.Combine(Path.GetTempPath(), "newsdata-" & Guid.NewGuid().ToString("N"))
+        CopyFolder(Path.Combine(strRoot, "stubs", "NewsServer", "data"), m_strDataDir)
         Dim oListener As New TcpListener(IPAddress.Loopback, 0)
         oListener.Start()
         Dim intPort As Integer = CType(oListener.LocalEndpoint, IPEndPoint).Port
