@@ -16,32 +16,19 @@ Public Class clsListView
     End Sub
 
     ''' <summary>
-    ''' Appends a row; the news type follows the shown subitems.
+    ''' Appends a row (the control's own ListViewMakeRow); the news type follows the shown subitems.
     ''' </summary>
-    Public Function ListViewMakeRow(ByVal strNewsType As String, ByVal lvw As ListView, ByVal image_index As Integer, ByVal item_title As String, ByVal strTag As String, ByVal ParamArray subitem_titles() As String) As ListViewItem
-        Dim lvi As ListViewItem = Nothing
-        Try
-            lvi = lvw.Items.Add(item_title, image_index)
-            lvi.Tag = strTag
-            For Each strSubItem As String In subitem_titles
-                lvi.SubItems.Add(strSubItem)
-            Next
-            lvi.SubItems.Add(strNewsType)
-        Catch ex As Exception
-            DetectErrorMsg(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString & ", " & System.Reflection.MethodBase.GetCurrentMethod.ToString(), ex, "")
-        End Try
-        Return lvi
-    End Function
+    Public Sub ListViewMakeRow(ByVal strNewsType As String, ByVal lvw As ListView, ByVal image_index As Integer, ByVal item_title As String, ByVal strTag As String, ByVal ParamArray subitem_titles() As String)
+        RefMain.ListViewMakeRow(lvw, image_index, item_title, strTag, subitem_titles.Concat({strNewsType}).ToArray())
+    End Sub
 
     ''' <summary>
-    ''' Inserts a live row at the top and keeps at most strMaxRow rows.
+    ''' Inserts a live row at the top (the control's own ListViewDataIn), adds its news type and
+    ''' keeps at most strMaxRow rows.
     ''' </summary>
     Public Function ListViewDataIn(ByVal strNewsType As String, ByVal lvw As ListView, ByVal image_index As Integer, ByVal item_title As String, ByVal strSubItem As String, ByVal strMaxRow As String, ByVal strTag As String) As ListViewItem
-        Dim lvi As ListViewItem = Nothing
+        Dim lvi As ListViewItem = RefMain.ListViewDataIn(lvw, image_index, item_title, strSubItem, strTag)
         Try
-            lvi = lvw.Items.Insert(0, item_title, image_index)
-            lvi.Tag = strTag
-            lvi.SubItems.Add(strSubItem)
             lvi.SubItems.Add(strNewsType)
             While lvw.Items.Count > Val(strMaxRow) AndAlso lvw.Items.Count > 1
                 lvw.Items.RemoveAt(lvw.Items.Count - 1)

@@ -23,7 +23,7 @@ Partial Public Class wcNews
             If lblErrorColumnist IsNot Nothing Then
                 lblErrorColumnist.Visible = False
             End If
-            ProgressBarColumnist.Location = New Point(pnlColumnistContent.Width / 2 - ProgressBarColumnist.Width / 2, pnlColumnistContent.Height / 2 - ProgressBarColumnist.Height / 2)
+            pnlColumnistContent_Resize(pnlColumnistContent, EventArgs.Empty)
             ProgressBarColumnist.Visible = True
             ProgressBarColumnist.BringToFront()
 
@@ -131,7 +131,7 @@ Partial Public Class wcNews
             Else
                 lblErrorColumnist.Text = "Cannot load the columnist list. Press Home to try again."
             End If
-            lblErrorColumnist.Location = New Point(pnlColumnistContent.Width / 2 - lblErrorColumnist.Width / 2, pnlColumnistContent.Height / 2 - lblErrorColumnist.Height / 2)
+            pnlColumnistContent_Resize(pnlColumnistContent, EventArgs.Empty)
             lblErrorColumnist.Visible = True
             lblErrorColumnist.BringToFront()
 
