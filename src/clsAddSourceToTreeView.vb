@@ -22,10 +22,6 @@ Public Class clsAddSourceToTreeView
         Dim intPos As Integer
 
         Try
-            If ModuleNews.frmOptionsNews Is Nothing Then
-                ModuleNews.frmOptionsNews = New DialogOptions
-                ModuleNews.frmOptionsNews.RefNews = RefNews
-            End If
             If RefNews.dictAllNewsCategory Is Nothing Then
                 RefNews.dictAllNewsCategory = New Dictionary(Of String, String)
             End If
