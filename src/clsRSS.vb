@@ -30,11 +30,6 @@ Public Class clsRSS
     Private TreeViewRSS As TreeView
     Private ListViewRSS As ListView
     Private ContextMenuRSS As ContextMenuStrip
-    ''' <summary>
-    ''' URLs being fetched now. A feed still being fetched is not asked for again.
-    ''' </summary>
-    Private ListOfLoadingURL As New List(Of String)
-    Private Const REQUEST_TIMEOUT As Integer = 30000
 
     Public Sub New(ByVal oTreeView As TreeView, ByVal oListView As ListView, ByVal oContextMenu As ContextMenuStrip)
         TreeViewRSS = oTreeView
@@ -115,80 +110,14 @@ Public Class clsRSS
             If strDate Is Nothing OrElse strDate.Trim = "" Then
                 Return ""
             End If
-            Dim dtDate As DateTime
-            If ParseRfc822Date(strDate.Trim, dtDate) Then
-                strResult = dtDate.ToString("yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture)
-            Else
-                Dim dtoDate As DateTimeOffset
-                If DateTimeOffset.TryParse(strDate.Trim, CultureInfo.InvariantCulture, DateTimeStyles.AssumeLocal, dtoDate) Then
-                    strResult = dtoDate.LocalDateTime.ToString("yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture)
-                End If
+            Dim dtoDate As DateTimeOffset
+            If DateTimeOffset.TryParse(strDate.Trim, CultureInfo.InvariantCulture, DateTimeStyles.AssumeLocal, dtoDate) Then
+                strResult = dtoDate.LocalDateTime.ToString("yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture)
             End If
         Catch ex As Exception
             strResult = strDate
         End Try
         Return strResult
-    End Function
-
-    ''' <summary>
-    ''' RFC 822 date to local time. The day name is optional, the year may have two digits, the
-    ''' seconds may be missing, and the zone is "+hhmm"/"-hhmm", GMT, UT, UTC, Z or a US zone.
-    ''' </summary>
-    Private Function ParseRfc822Date(ByVal strDate As String, ByRef dtDate As DateTime) As Boolean
-        Dim strText As String = strDate
-        If strText.Contains(",") Then
-            strText = strText.Substring(strText.IndexOf(",") + 1).Trim
-        End If
-        Dim arrPart As String() = strText.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
-        If arrPart.Length < 4 Then
-            Return False
-        End If
-        Dim strZone As String = "GMT"
-        Dim strDateTime As String = String.Join(" ", arrPart, 0, 4)
-        If arrPart.Length >= 5 Then
-            strZone = arrPart(4).ToUpper
-        End If
-        Dim arrFormat As String() = {"d MMM yyyy HH:mm:ss", "d MMM yyyy HH:mm", "d MMM yy HH:mm:ss", "d MMM yy HH:mm"}
-        Dim dtValue As DateTime
-        If Not DateTime.TryParseExact(strDateTime, arrFormat, CultureInfo.InvariantCulture, DateTimeStyles.None, dtValue) Then
-            Return False
-        End If
-        Dim intOffsetMinute As Integer = 0
-        If (strZone.StartsWith("+") OrElse strZone.StartsWith("-")) AndAlso strZone.Length = 5 Then
-            Dim intHour, intMinute As Integer
-            If Not Integer.TryParse(strZone.Substring(1, 2), intHour) OrElse Not Integer.TryParse(strZone.Substring(3, 2), intMinute) Then
-                Return False
-            End If
-            intOffsetMinute = intHour * 60 + intMinute
-            If strZone.StartsWith("-") Then
-                intOffsetMinute = -intOffsetMinute
-            End If
-        Else
-            Select Case strZone
-                Case "GMT", "UT", "UTC", "Z"
-                    intOffsetMinute = 0
-                Case "EST"
-                    intOffsetMinute = -5 * 60
-                Case "EDT"
-                    intOffsetMinute = -4 * 60
-                Case "CST"
-                    intOffsetMinute = -6 * 60
-                Case "CDT"
-                    intOffsetMinute = -5 * 60
-                Case "MST"
-                    intOffsetMinute = -7 * 60
-                Case "MDT"
-                    intOffsetMinute = -6 * 60
-                Case "PST"
-                    intOffsetMinute = -8 * 60
-                Case "PDT"
-                    intOffsetMinute = -7 * 60
-                Case Else
-                    Return False
-            End Select
-        End If
-        dtDate = New DateTimeOffset(dtValue, TimeSpan.FromMinutes(intOffsetMinute)).LocalDateTime
-        Return True
     End Function
 
     ''' <summary>
@@ -236,13 +165,12 @@ Public Class clsRSS
     End Sub
 
     ''' <summary>
-    ''' Starts fetching one feed on a background worker, unless it is being fetched already.
+    ''' Starts fetching one feed on a background worker.
     ''' </summary>
     Private Sub GetRSS(ByVal strUrl As String)
-        If strUrl Is Nothing OrElse strUrl = "" OrElse ListOfLoadingURL.Contains(strUrl) Then
+        If strUrl Is Nothing OrElse strUrl = "" Then
             Exit Sub
         End If
-        ListOfLoadingURL.Add(strUrl)
         Dim oWorker As New BackgroundWorker
         AddHandler oWorker.DoWork, AddressOf oWorker_DoWork
         AddHandler oWorker.RunWorkerCompleted, AddressOf oWorker_RunWorkerCompleted
@@ -261,17 +189,10 @@ Public Class clsRSS
             If oRequestProxy IsNot Nothing Then
                 oRequest.Proxy = oRequestProxy
             End If
-            oRequest.Timeout = REQUEST_TIMEOUT
-            oRequest.ReadWriteTimeout = REQUEST_TIMEOUT
             Dim oDoc As New XmlDocument
             Using oResponse As WebResponse = oRequest.GetResponse()
                 Using oStream As Stream = oResponse.GetResponseStream()
-                    Dim oSetting As New XmlReaderSettings
-                    oSetting.DtdProcessing = DtdProcessing.Ignore
-                    oSetting.XmlResolver = Nothing
-                    Using oReader As XmlReader = XmlReader.Create(oStream, oSetting)
-                        oDoc.Load(oReader)
-                    End Using
+                    oDoc.Load(oStream)
                 End Using
             End Using
             Dim oItems As XmlNodeList = oDoc.GetElementsByTagName("item")
@@ -293,7 +214,6 @@ Public Class clsRSS
             CType(sender, BackgroundWorker).Dispose()
             Dim arrResult As Object() = e.Result
             Dim strUrl As String = arrResult(0)
-            ListOfLoadingURL.Remove(strUrl)
             If arrResult(1) Is Nothing Then
                 RaiseEvent SendLoging("Cannot get " & strUrl & " : " & arrResult(2))
                 Exit Sub

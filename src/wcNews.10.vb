@@ -315,8 +315,8 @@ Partial Public Class wcNews
                         If MsgBox("Do you want to remove " & oTreeNode.Name & "?", vbQuestion + vbYesNo, "Confirm !") = MsgBoxResult.Yes Then
                             If TreeViewRSS.Nodes.ContainsKey(oTreeNode.Parent.Name) Then
                                 TreeViewRSS.Nodes.Item(oTreeNode.Parent.Name).Nodes.RemoveByKey(oTreeNode.Name)
-                                If oRSS.DetailRSS.ContainsKey(oTreeNode.Name) Then
-                                    oRSS.DetailRSS.Remove(oTreeNode.Name)
+                                If oRSS.DetailRSS.ContainsKey(oTreeNode.Tag) Then
+                                    oRSS.DetailRSS.Remove(oTreeNode.Tag)
                                     SetTextNumbetNotReaded()
                                 End If
                             End If
@@ -345,8 +345,8 @@ Partial Public Class wcNews
                         If TreeViewRSS.Nodes.ContainsKey(oTreeNode.Name) Then
                             For Each rssRootTreeNode As TreeNode In oTreeNode.Nodes.Cast(Of TreeNode).ToList()
                                 TreeViewRSS.Nodes.Item(oTreeNode.Name).Nodes.RemoveByKey(rssRootTreeNode.Name)
-                                If oRSS.DetailRSS.ContainsKey(rssRootTreeNode.Name) Then
-                                    oRSS.DetailRSS.Remove(rssRootTreeNode.Name)
+                                If oRSS.DetailRSS.ContainsKey(rssRootTreeNode.Tag) Then
+                                    oRSS.DetailRSS.Remove(rssRootTreeNode.Tag)
                                 End If
                             Next
                             TreeViewRSS.Nodes.RemoveByKey(oTreeNode.Name)
@@ -371,9 +371,10 @@ Partial Public Class wcNews
     Private Sub frmSetting_RemoveRSS(ByVal group As String, ByVal title As String) Handles frmSetting.RemoveRSS
         Try
             If TreeViewRSS.Nodes.ContainsKey(group) Then
+                Dim oTreeNode As TreeNode = TreeViewRSS.Nodes.Item(group).Nodes.Item(title)
                 TreeViewRSS.Nodes.Item(group).Nodes.RemoveByKey(title)
-                If oRSS.DetailRSS.ContainsKey(title) Then
-                    oRSS.DetailRSS.Remove(title)
+                If oRSS.DetailRSS.ContainsKey(oTreeNode.Tag) Then
+                    oRSS.DetailRSS.Remove(oTreeNode.Tag)
                     SetTextNumbetNotReaded()
                 End If
             End If

@@ -143,10 +143,14 @@ Partial Public Class wcNews
         End Get
         Set(ByVal value As Boolean)
             If bDisplayStockInsight <> value Then
-                bDisplayStockInsight = value
-                If bloaded Then
+                If bloaded AndAlso CanUseInsightNews AndAlso Not bDoHideStockInsight Then
+                    ' The hide button's toggle sets this property again, inside its guard.
                     SetHideButton()
-                    RaiseEvent DisplayStockInsightChange()
+                Else
+                    bDisplayStockInsight = value
+                    If bloaded Then
+                        RaiseEvent DisplayStockInsightChange()
+                    End If
                 End If
             End If
         End Set

@@ -317,7 +317,7 @@ Partial Public Class wcNews
                 For Each obj As clsTabPageData In dictPageInfo.Values
                     Dim newPrevNum As Integer = 3
                     If obj.WhereDate <> TypeDate.Current Then
-                        Dim oldPrevnum As Integer = obj.WhereDate
+                        Dim oldPrevnum As Integer = obj.Prevnum
                         If oldPrevnum < 3 Then newPrevNum = 3 Else newPrevNum = oldPrevnum
                     End If
                     obj.Prevnum = newPrevNum

@@ -39,15 +39,19 @@ Public Class ColumnistTests
         Assert.True(WaitFor(Function() Find(Of TabControl)(oNews, "tcColumnist").TabPages.Count = 3))
     End Sub
 
+    Private Function NewInsightNews() As wcNews
+        Return NewNews(oLog, Sub(n)
+                                 n.CanUseInsightNews = True
+                                 n.MainWebUrl = strUrl
+                                 n.StockInsightPath = "insight/index.html"
+                                 n.StockInsightWidth = 300
+                                 n.DisplayStockInsight = True
+                             End Sub)
+    End Function
+
     <Fact>
     Public Sub TheInsightPanelFollowsTheSearchedSymbolAndHides()
-        Dim oNews As wcNews = NewNews(oLog, Sub(n)
-                                               n.CanUseInsightNews = True
-                                               n.MainWebUrl = strUrl
-                                               n.StockInsightPath = "insight/index.html"
-                                               n.StockInsightWidth = 300
-                                               n.DisplayStockInsight = True
-                                           End Sub)
+        Dim oNews As wcNews = NewInsightNews()
         Dim pnl As Panel = Find(Of Panel)(oNews, "pnlStockInsight")
         Assert.Equal(300, Run(Function() pnl.Width))
         Assert.True(WaitFor(Function() Count(oLog, "LoadComplete(") > 0))
@@ -57,6 +61,20 @@ Public Class ColumnistTests
         Assert.Equal(Run(Function() Find(Of Panel)(oNews, "pnlButtonHide").Width), Run(Function() pnl.Width))
         Assert.False(oNews.DisplayStockInsight)
         Run(Sub() Find(Of Button)(oNews, "btnHideStockInsight").PerformClick())
+        Assert.Equal(300, Run(Function() pnl.Width))
+        Assert.Equal(2, Count(oLog, "DisplayStockInsightChange("))
+    End Sub
+
+    <Fact>
+    Public Sub TheHostHidesAndShowsTheInsightPanelThroughDisplayStockInsight()
+        Dim oNews As wcNews = NewInsightNews()
+        Dim pnl As Panel = Find(Of Panel)(oNews, "pnlStockInsight")
+        Run(Sub() oNews.DisplayStockInsight = False)
+        Assert.False(oNews.DisplayStockInsight)
+        Assert.Equal(Run(Function() Find(Of Panel)(oNews, "pnlButtonHide").Width), Run(Function() pnl.Width))
+        Assert.Equal(1, Count(oLog, "DisplayStockInsightChange("))
+        Run(Sub() oNews.DisplayStockInsight = True)
+        Assert.True(oNews.DisplayStockInsight)
         Assert.Equal(300, Run(Function() pnl.Width))
         Assert.Equal(2, Count(oLog, "DisplayStockInsightChange("))
     End Sub

@@ -10,6 +10,7 @@ Public Class OptionsTests
     Public Sub New()
         oNews = NewNews(oLog, Sub(n)
                                   n.NewsOptions = OPTIONS
+                                  n.HighLightStock = "PTT,#FF00FF"
                                   n.Flash = False
                               End Sub)
         lv = Find(Of ListView)(oNews, "ListView_news")
@@ -41,7 +42,7 @@ Public Class OptionsTests
                 Assert.True(Dlg(Of TabControl)("TabControl_option").TabPages(0).Enabled)
                 Dlg(Of Button)("Button_Cancel").PerformClick()
             End Sub)
-        Assert.Equal("Investor Relations", oNews.oSource.CheckSource("IR"))
+        Assert.Contains(Rows(lv), Function(r) r.Contains("  Investor Relations  [ "))
     End Sub
 
     <Fact>
@@ -85,19 +86,21 @@ Public Class OptionsTests
 
     <Fact>
     Public Sub AHighlightedStockColoursItsRowsWhileTheBoxIsTicked()
+        Dim PttColours = Function() Run(Function() lv.Items.Cast(Of ListViewItem).Where(Function(i) i.SubItems(1).Text.Contains("[ PTT ]") AndAlso i.ImageIndex <> 3).Select(Function(i) i.ForeColor.ToArgb()).ToList())
+        Assert.NotEmpty(PttColours())
+        Assert.All(PttColours(), Sub(c) Assert.Equal(Color.Magenta.ToArgb(), c))
+        Run(Sub() oNews.DataIn(NewsMsg("09:00:01", "Live PTT", "SET", "PTT", "ENERG", "1001")))
+        Assert.Equal(Color.Magenta.ToArgb(), Run(Function() lv.Items(0).ForeColor.ToArgb()))
         OpenDialog()
         Run(Sub()
-                oNews.TempHashStock.Add("PTT", Color.Magenta)
-                Dlg(Of ListView)("ListView_stock").Items.Add("PTT")
-                Dlg(Of CheckBox)("CheckBox_highlight").Checked = True
+                Assert.Equal({"PTT"}, Dlg(Of ListView)("ListView_stock").Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray())
+                Assert.Equal(Color.Magenta.ToArgb(), Dlg(Of ListView)("ListView_stock").Items(0).ForeColor.ToArgb())
+                Assert.True(Dlg(Of CheckBox)("CheckBox_highlight").Checked)
+                Dlg(Of CheckBox)("CheckBox_highlight").Checked = False
             End Sub)
         CloseDialog("Button_OK")
         Assert.Equal("PTT,#FF00FF", oNews.HighLightStock)
-        Dim arrPtt = Run(Function() lv.Items.Cast(Of ListViewItem).Where(Function(i) i.SubItems(1).Text.Contains("[ PTT ]") AndAlso i.ImageIndex <> 3).Select(Function(i) i.ForeColor).ToList())
-        Assert.NotEmpty(arrPtt)
-        Assert.All(arrPtt, Sub(c) Assert.Equal(Color.Magenta.ToArgb(), c.ToArgb()))
-        Run(Sub() oNews.DataIn(NewsMsg("09:00:01", "Live PTT", "SET", "PTT", "ENERG", "1001")))
-        Assert.Equal(Color.Magenta.ToArgb(), Run(Function() lv.Items(0).ForeColor.ToArgb()))
+        Assert.DoesNotContain(Color.Magenta.ToArgb(), PttColours())
     End Sub
 
     <Fact>
@@ -108,7 +111,7 @@ Public Class OptionsTests
                 Dlg(Of TreeView)("TreeView_source_Customize").Nodes("SET").Checked = True
                 Dlg(Of TextBox)("TextBoxstock").Text = "  "
                 Raise(Dlg(Of TextBox)("TextBoxstock"), "OnKeyDown", New KeyEventArgs(Keys.Enter))
-                Assert.Equal(0, Dlg(Of ListView)("ListView_stock").Items.Count)
+                Assert.Equal(1, Dlg(Of ListView)("ListView_stock").Items.Count)
                 Dlg(Of Button)("Button_Cancel").PerformClick()
             End Sub)
         Assert.Equal("", oNews.Source)

@@ -83,9 +83,26 @@ Public Class RSSTests
     End Sub
 
     <Fact>
+    Public Sub RemovingAFeedInTheDialogLowersTheUnreadTotalAtOnce()
+        Dim tp As TabPage = Find(Of TabPage)(oNews, "RSSFeeds")
+        Assert.True(WaitFor(Function() tp.Text = "RSSFeeds (6)"))
+        Run(Sub() oNews.BeginInvoke(Sub() Find(Of ToolStrip)(oNews, "ToolStripRSS").Items("tsSettingRSS").PerformClick()))
+        Assert.True(WaitFor(Function() Application.OpenForms.OfType(Of frmRSSSetting).Any()))
+        Run(Sub()
+                Dim oForm As frmRSSSetting = Application.OpenForms.OfType(Of frmRSSSetting).First()
+                CType(oForm.Controls.Find("ListView1", True)(0), ListView).Items.Cast(Of ListViewItem).First(Function(i) i.SubItems(1).Text = "World Markets").Selected = True
+                CType(oForm.Controls.Find("btnRemove", True)(0), Button).PerformClick()
+                oForm.Close()
+            End Sub)
+        Assert.True(WaitFor(Function() tp.Text = "RSSFeeds (3)", 5000), Run(Function() tp.Text))
+    End Sub
+
+    <Fact>
     Public Sub TheIntervalBoxChangesTheRefreshPeriod()
         Run(Sub() CType(Find(Of ToolStrip)(oNews, "ToolStripRSS").Items("ToolStripComboBox1"), ToolStripComboBox).SelectedItem = "30-Second")
         Assert.Contains("SaveIntervalRSS(30-Second)", oLog)
         Assert.Equal("30-Second", oNews.strInterValRSS)
+        Dim oRSS As clsRSS = GetType(wcNews).GetProperty("oRSS", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(oNews)
+        Assert.Equal(30000, Run(Function() oRSS.oTimerRSS.Interval))
     End Sub
 End Class

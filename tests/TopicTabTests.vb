@@ -33,11 +33,15 @@ Public Class TopicTabTests
         Assert.False(Run(Function() Find(Of Button)(oNews, "Button_language").Enabled))
         Assert.Equal("Previous 3 Month(s)", Run(Function() Find(Of Label)(oNews, "Label_date").Text))
 
+        Dim arrStock As List(Of String) = Rows(lv)
+        Dim strPage As String = Run(Function() Find(Of GroupBox)(oNews, "GroupBox_option").Text)
         Reload(oLog, Sub() tc.SelectedIndex = 3)
         Dim lvBanks As ListView = Run(Function() CType(tc.TabPages(3).Controls("ListView_news3"), ListView))
-        Assert.All(Rows(lvBanks), Sub(r) Assert.DoesNotMatch("\[ (PTT|PTTEP|AOT|ADVANC|CPALL|TRUE|BEM) \]", r))
+        Assert.NotEmpty(Rows(lvBanks))
+        Assert.All(Rows(lvBanks), Sub(r) Assert.Matches("\[ (KBANK|SCB|BBL|-) \]", r))
         Run(Sub() tc.SelectedIndex = 1)
-        Assert.Equal(Rows(lv).Count, Run(Function() lv.Items.Count))
+        Assert.Equal(arrStock, Rows(lv))
+        Assert.Equal(strPage, Run(Function() Find(Of GroupBox)(oNews, "GroupBox_option").Text))
         Assert.Contains("tp'_'6700#1;3;M;", oNews.GetNewsAllParam())
         Assert.Contains("tp'_'BANKS#1;3;M;", oNews.GetNewsAllParam())
     End Sub
@@ -55,6 +59,27 @@ Public Class TopicTabTests
         Reload(oLog, Sub() Find(Of Button)(oNews, "Button_reset").PerformClick())
         Assert.Equal("Previous 3 Month(s)", Run(Function() Find(Of Label)(oNews, "Label_date").Text))
         Assert.Contains(Rows(lv), Function(r) Not r.Contains("[ PTTEP ]"))
+    End Sub
+
+    <Fact>
+    Public Sub ATabsPreviousSixMonthsStaysAfterASearchOnAnotherTab()
+        Reload(oLog, Sub() tc.SelectedIndex = 1)
+        Run(Sub() oNews.BeginInvoke(Sub() Find(Of Button)(oNews, "Button_option").PerformClick()))
+        Assert.True(WaitFor(Function() frmOptionsNews.Visible))
+        Reload(oLog, Sub()
+                         CType(frmOptionsNews.Controls.Find("RadioButton_date_previous", True)(0), RadioButton).Checked = True
+                         CType(frmOptionsNews.Controls.Find("NumericUpDown_number", True)(0), NumericUpDown).Value = 6
+                         CType(frmOptionsNews.Controls.Find("ComboBox_time", True)(0), ComboBox).SelectedIndex = 2
+                         CType(frmOptionsNews.Controls.Find("Button_OK", True)(0), Button).PerformClick()
+                     End Sub)
+        Assert.Equal("Previous 6 Month(s)", Run(Function() Find(Of Label)(oNews, "Label_date").Text))
+        Run(Sub() tc.SelectedIndex = 0)
+        Reload(oLog, Sub()
+                         Find(Of TextBox)(oNews, "Box_searchsymbol").Text = "DELTA"
+                         Raise(Find(Of TextBox)(oNews, "Box_searchsymbol"), "OnKeyDown", New KeyEventArgs(Keys.Enter))
+                     End Sub)
+        Reload(oLog, Sub() tc.SelectedIndex = 1)
+        Assert.Equal("Previous 6 Month(s)", Run(Function() Find(Of Label)(oNews, "Label_date").Text))
     End Sub
 
     <Fact>

@@ -1,7 +1,6 @@
 '------------------------------------------------------------------------------
 ' Strongly typed access to the images in Resources.resx (the project's own resources).
 '------------------------------------------------------------------------------
-Option Strict On
 Option Explicit On
 
 Namespace My.Resources

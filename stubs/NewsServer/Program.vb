@@ -16,15 +16,11 @@ Module Program
 
     Function Main(ByVal args() As String) As Integer
         Dim iPort As Integer
-        If args.Length < 1 OrElse Not Integer.TryParse(args(0), iPort) Then
-            Console.Error.WriteLine("Usage: mono NewsServer.exe PORT [DATA_FOLDER]")
+        If args.Length < 2 OrElse Not Integer.TryParse(args(0), iPort) Then
+            Console.Error.WriteLine("Usage: mono NewsServer.exe PORT DATA_FOLDER")
             Return 2
         End If
-        If args.Length >= 2 Then
-            strDataFolder = Path.GetFullPath(args(1))
-        Else
-            strDataFolder = FindDefaultDataFolder()
-        End If
+        strDataFolder = Path.GetFullPath(args(1))
         If Not Directory.Exists(strDataFolder) Then
             Console.Error.WriteLine("Data folder not found: " & strDataFolder)
             Return 2
@@ -43,28 +39,13 @@ Module Program
         Loop
     End Function
 
-    ' "data" in the current folder, else "data" beside the program or in one of its parent folders.
-    Private Function FindDefaultDataFolder() As String
-        Dim strCandidate As String = Path.GetFullPath("data")
-        If Directory.Exists(strCandidate) Then Return strCandidate
-        Dim oFolder As DirectoryInfo = New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-        While oFolder IsNot Nothing
-            Dim strTry As String = Path.Combine(oFolder.FullName, "data")
-            If Directory.Exists(strTry) Then Return strTry
-            oFolder = oFolder.Parent
-        End While
-        Return strCandidate
-    End Function
-
     Private Sub HandleContext(ByVal oState As Object)
         Dim oContext As HttpListenerContext = CType(oState, HttpListenerContext)
         Try
             If oContext.Request.HttpMethod = "POST" Then
                 HandleSoap(oContext)
-            ElseIf oContext.Request.HttpMethod = "GET" Then
-                HandleGet(oContext)
             Else
-                WriteResponse(oContext, 405, "text/plain; charset=utf-8", "Method not allowed")
+                HandleGet(oContext)
             End If
         Catch ex As Exception
             Console.Error.WriteLine("Request failed: " & ex.Message)
@@ -76,10 +57,9 @@ Module Program
     End Sub
 
     Private Sub HandleGet(ByVal oContext As HttpListenerContext)
-        Dim strWww As String = Path.GetFullPath(Path.Combine(strDataFolder, "www"))
         Dim strRelative As String = Uri.UnescapeDataString(oContext.Request.Url.AbsolutePath).TrimStart("/"c)
-        Dim strFile As String = Path.GetFullPath(Path.Combine(strWww, strRelative.Replace("/"c, Path.DirectorySeparatorChar)))
-        If Not strFile.StartsWith(strWww & Path.DirectorySeparatorChar, StringComparison.Ordinal) OrElse Not File.Exists(strFile) Then
+        Dim strFile As String = Path.Combine(strDataFolder, "www", strRelative)
+        If Not File.Exists(strFile) Then
             WriteResponse(oContext, 404, "text/plain; charset=utf-8", "Not found")
             Return
         End If
