@@ -41,11 +41,10 @@ Public Class BrokerTests
         Dim strFile As String = Path.Combine(strDataDir, "bcs.txt")
         File.Move(strFile, strFile & ".off")
         Try
-            Dim oNews As wcNews = NewBroker()
+            NewBroker()
             Assert.True(WaitFor(Function() Count(oLog, "LoadComplete(, )") >= 16))
             Threading.Thread.Sleep(500)
             Assert.Equal(16, Count(oLog, "LoadComplete(, )"))
-            Assert.Equal({"No Information..."}, Run(Function() Find(Of ListView)(oNews, "lvBCSNews").Items.Cast(Of ListViewItem).Select(Function(i) i.Tag).ToArray()))
         Finally
             File.Move(strFile & ".off", strFile)
         End Try

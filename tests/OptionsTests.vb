@@ -22,6 +22,7 @@ Public Class OptionsTests
     End Function
 
     Private Sub OpenDialog()
+        Assert.True(WaitFor(Function() Not frmOptionsNews.Visible))
         Run(Sub() oNews.BeginInvoke(Sub() Find(Of Button)(oNews, "Button_option").PerformClick()))
         Assert.True(WaitFor(Function() frmOptionsNews.Visible))
     End Sub

@@ -44,16 +44,16 @@ Public Module TestHost
         oThread.Start()
         oReady.WaitOne()
 
-        Dim strRoot As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", ".."))
+        Dim strBin As String = Path.GetDirectoryName(GetType(TestHost).Assembly.Location)
+        Dim strRoot As String = Path.GetFullPath(Path.Combine(strBin, "..", "..", "..", ".."))
         m_strDataDir = Path.Combine(Path.GetTempPath(), "newsdata-" & Guid.NewGuid().ToString("N"))
         CopyFolder(Path.Combine(strRoot, "stubs", "NewsServer", "data"), m_strDataDir)
         Dim oListener As New TcpListener(IPAddress.Loopback, 0)
         oListener.Start()
         Dim intPort As Integer = CType(oListener.LocalEndpoint, IPEndPoint).Port
         oListener.Stop()
-        oServer = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "NewsServer.exe") & """ " & intPort & " """ & strDataDir & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        oServer = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(strBin, "NewsServer.exe") & """ " & intPort & " """ & strDataDir & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
         oServer.StandardOutput.ReadLine()
-        AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() oServer.Kill()
         AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() oServer.Kill()
         strUrl = "http://127.0.0.1:" & intPort & "/"
     End Sub
@@ -96,6 +96,9 @@ Public Module TestHost
     ''' </summary>
     Public Function NewNews(ByVal oLog As List(Of String), Optional ByVal oSetup As Action(Of wcNews) = Nothing, Optional ByVal bLoad As Boolean = True) As wcNews
         Return Run(Function()
+                       ' Each control gets a new options dialog, as in a new program.
+                       If frmOptionsNews IsNot Nothing Then frmOptionsNews.Dispose()
+                       frmOptionsNews = Nothing
                        Dim oForm As New Form With {.Width = 1200, .Height = 700}
                        Dim oNews As New wcNews With {.Dock = DockStyle.Fill, .URL = strUrl, .UserId = "u1"}
                        For Each oEvent As EventInfo In GetType(wcNews).GetEvents(BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.DeclaredOnly)
