@@ -17,23 +17,13 @@ Public Class OptionsTests
         Assert.True(WaitFor(Function() Count(oLog, "LoadComplete(") > 0))
     End Sub
 
-    Private Function Dlg(Of T As Control)(ByVal strName As String) As T
-        Return CType(frmOptionsNews.Controls.Find(strName, True)(0), T)
-    End Function
-
-    Private Sub OpenDialog()
-        Assert.True(WaitFor(Function() Not frmOptionsNews.Visible))
-        Run(Sub() oNews.BeginInvoke(Sub() Find(Of Button)(oNews, "Button_option").PerformClick()))
-        Assert.True(WaitFor(Function() frmOptionsNews.Visible))
-    End Sub
-
     Private Sub CloseDialog(ByVal strButton As String)
         Reload(oLog, Sub() Dlg(Of Button)(strButton).PerformClick())
     End Sub
 
     <Fact>
     Public Sub TheDialogOpensWithItsListsAndTheStoredSettings()
-        OpenDialog()
+        OpenDialog(oNews)
         Run(Sub()
                 Assert.Equal("Investor Relations", Dlg(Of TreeView)("TreeView_source_Customize").Nodes("IR").Text)
                 Assert.Equal("พลังงาน", Dlg(Of TreeView)("TreeView_sector_th").Nodes("Resources").Nodes("ENERG").Text)
@@ -48,7 +38,7 @@ Public Class OptionsTests
 
     <Fact>
     Public Sub OKWithASourceAndSectorReloadsOnlyMatchingNewsAndFiltersLiveNews()
-        OpenDialog()
+        OpenDialog(oNews)
         Run(Sub()
                 Dlg(Of RadioButton)("RadioButton_source_customize").Checked = True
                 Dlg(Of TreeView)("TreeView_source_Customize").Nodes("IR").Checked = True
@@ -70,7 +60,7 @@ Public Class OptionsTests
 
     <Fact>
     Public Sub ADateRangeAndMultimediaChoiceReloadWithThatRangeAndKind()
-        OpenDialog()
+        OpenDialog(oNews)
         Run(Sub()
                 Dlg(Of RadioButton)("RadioButton_date_previous").Checked = True
                 Dlg(Of NumericUpDown)("NumericUpDown_number").Value = 7
@@ -92,7 +82,7 @@ Public Class OptionsTests
         Assert.All(PttColours(), Sub(c) Assert.Equal(Color.Magenta.ToArgb(), c))
         Run(Sub() oNews.DataIn(NewsMsg("09:00:01", "Live PTT", "SET", "PTT", "ENERG", "1001")))
         Assert.Equal(Color.Magenta.ToArgb(), Run(Function() lv.Items(0).ForeColor.ToArgb()))
-        OpenDialog()
+        OpenDialog(oNews)
         Run(Sub()
                 Assert.Equal({"PTT"}, Dlg(Of ListView)("ListView_stock").Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray())
                 Assert.Equal(Color.Magenta.ToArgb(), Dlg(Of ListView)("ListView_stock").Items(0).ForeColor.ToArgb())
@@ -106,7 +96,7 @@ Public Class OptionsTests
 
     <Fact>
     Public Sub CancelKeepsTheStoredSettingsAndAnEmptySymbolAddsNothing()
-        OpenDialog()
+        OpenDialog(oNews)
         Run(Sub()
                 Dlg(Of RadioButton)("RadioButton_source_customize").Checked = True
                 Dlg(Of TreeView)("TreeView_source_Customize").Nodes("SET").Checked = True
@@ -116,7 +106,7 @@ Public Class OptionsTests
                 Dlg(Of Button)("Button_Cancel").PerformClick()
             End Sub)
         Assert.Equal("", oNews.Source)
-        OpenDialog()
+        OpenDialog(oNews)
         Run(Sub()
                 Assert.True(Dlg(Of RadioButton)("RadioButton_all").Checked)
                 Assert.False(Dlg(Of TreeView)("TreeView_source_Customize").Nodes("SET").Checked)

@@ -23,6 +23,22 @@ Public Class RSSTests
         Return Run(Function() tv.Nodes.Cast(Of TreeNode).SelectMany(Function(g) g.Nodes.Cast(Of TreeNode)).Select(Function(f) f.Text).ToArray())
     End Function
 
+    Private Sub ToolStripClick(ByVal strItem As String)
+        Run(Sub() oNews.BeginInvoke(Sub() Find(Of ToolStrip)(oNews, "ToolStripRSS").Items(strItem).PerformClick()))
+    End Sub
+
+    ''' <summary>
+    ''' In the open Manage RSS dialog, removes the feed with that title and closes the dialog.
+    ''' </summary>
+    Private Sub RemoveInManageRSS(ByVal strTitle As String)
+        Run(Sub()
+                Dim oForm As frmRSSSetting = Application.OpenForms.OfType(Of frmRSSSetting).First()
+                CType(oForm.Controls.Find("ListView1", True)(0), ListView).Items.Cast(Of ListViewItem).First(Function(i) i.SubItems(1).Text = strTitle).Selected = True
+                CType(oForm.Controls.Find("btnRemove", True)(0), Button).PerformClick()
+                oForm.Close()
+            End Sub)
+    End Sub
+
     <Fact>
     Public Sub SavedFeedsAppearWithTheirUnreadCountsAndAFailingOneIsReported()
         Assert.True(WaitFor(Function() FeedTexts().SequenceEqual({"Market News (3)", "World Markets (3)", "Missing (0)"})), String.Join("|", FeedTexts()))
@@ -51,7 +67,6 @@ Public Class RSSTests
 
     <Fact>
     Public Sub TheDialogsAddAGroupAndAFeedAndRemoveIt()
-        Dim ToolStripClick = Sub(strItem As String) Run(Sub() oNews.BeginInvoke(Sub() Find(Of ToolStrip)(oNews, "ToolStripRSS").Items(strItem).PerformClick()))
         ToolStripClick("ToolStripManageGroup")
         Assert.True(WaitFor(Function() Application.OpenForms.OfType(Of frmFolderSetting).Any()))
         Run(Sub()
@@ -73,12 +88,7 @@ Public Class RSSTests
             End Sub)
         Assert.True(WaitFor(Function() tv.Nodes("Thai").Nodes.Count = 1 AndAlso tv.Nodes("Thai").Nodes(0).Text = "Economy (2)"))
         Assert.Contains("Thai,Economy;" & strUrl & "rss/economy.xml", oNews.GetRSS())
-        Run(Sub()
-                Dim oForm As frmRSSSetting = Application.OpenForms.OfType(Of frmRSSSetting).First()
-                CType(oForm.Controls.Find("ListView1", True)(0), ListView).Items.Cast(Of ListViewItem).Last().Selected = True
-                CType(oForm.Controls.Find("btnRemove", True)(0), Button).PerformClick()
-                oForm.Close()
-            End Sub)
+        RemoveInManageRSS("Economy")
         Assert.True(WaitFor(Function() tv.Nodes("Thai").Nodes.Count = 0))
     End Sub
 
@@ -86,14 +96,9 @@ Public Class RSSTests
     Public Sub RemovingAFeedInTheDialogLowersTheUnreadTotalAtOnce()
         Dim tp As TabPage = Find(Of TabPage)(oNews, "RSSFeeds")
         Assert.True(WaitFor(Function() tp.Text = "RSSFeeds (6)"))
-        Run(Sub() oNews.BeginInvoke(Sub() Find(Of ToolStrip)(oNews, "ToolStripRSS").Items("tsSettingRSS").PerformClick()))
+        ToolStripClick("tsSettingRSS")
         Assert.True(WaitFor(Function() Application.OpenForms.OfType(Of frmRSSSetting).Any()))
-        Run(Sub()
-                Dim oForm As frmRSSSetting = Application.OpenForms.OfType(Of frmRSSSetting).First()
-                CType(oForm.Controls.Find("ListView1", True)(0), ListView).Items.Cast(Of ListViewItem).First(Function(i) i.SubItems(1).Text = "World Markets").Selected = True
-                CType(oForm.Controls.Find("btnRemove", True)(0), Button).PerformClick()
-                oForm.Close()
-            End Sub)
+        RemoveInManageRSS("World Markets")
         Assert.True(WaitFor(Function() tp.Text = "RSSFeeds (3)", 5000), Run(Function() tp.Text))
     End Sub
 

@@ -157,6 +157,22 @@ Public Module TestHost
     End Function
 
     ''' <summary>
+    ''' A control of the options dialog.
+    ''' </summary>
+    Public Function Dlg(Of T As Control)(ByVal strName As String) As T
+        Return CType(frmOptionsNews.Controls.Find(strName, True)(0), T)
+    End Function
+
+    ''' <summary>
+    ''' Opens the options dialog with its button. It is shown modal, so the click is posted.
+    ''' </summary>
+    Public Sub OpenDialog(ByVal oNews As wcNews)
+        Assert.True(WaitFor(Function() Not frmOptionsNews.Visible))
+        Run(Sub() oNews.BeginInvoke(Sub() Find(Of Button)(oNews, "Button_option").PerformClick()))
+        Assert.True(WaitFor(Function() frmOptionsNews.Visible))
+    End Sub
+
+    ''' <summary>
     ''' Raises a control's event as Windows Forms does, through its protected On… method.
     ''' </summary>
     Public Sub Raise(ByVal oControl As Control, ByVal strMethod As String, ByVal e As EventArgs)

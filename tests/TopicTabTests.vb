@@ -64,13 +64,12 @@ Public Class TopicTabTests
     <Fact>
     Public Sub ATabsPreviousSixMonthsStaysAfterASearchOnAnotherTab()
         Reload(oLog, Sub() tc.SelectedIndex = 1)
-        Run(Sub() oNews.BeginInvoke(Sub() Find(Of Button)(oNews, "Button_option").PerformClick()))
-        Assert.True(WaitFor(Function() frmOptionsNews.Visible))
+        OpenDialog(oNews)
         Reload(oLog, Sub()
-                         CType(frmOptionsNews.Controls.Find("RadioButton_date_previous", True)(0), RadioButton).Checked = True
-                         CType(frmOptionsNews.Controls.Find("NumericUpDown_number", True)(0), NumericUpDown).Value = 6
-                         CType(frmOptionsNews.Controls.Find("ComboBox_time", True)(0), ComboBox).SelectedIndex = 2
-                         CType(frmOptionsNews.Controls.Find("Button_OK", True)(0), Button).PerformClick()
+                         Dlg(Of RadioButton)("RadioButton_date_previous").Checked = True
+                         Dlg(Of NumericUpDown)("NumericUpDown_number").Value = 6
+                         Dlg(Of ComboBox)("ComboBox_time").SelectedIndex = 2
+                         Dlg(Of Button)("Button_OK").PerformClick()
                      End Sub)
         Assert.Equal("Previous 6 Month(s)", Run(Function() Find(Of Label)(oNews, "Label_date").Text))
         Run(Sub() tc.SelectedIndex = 0)
