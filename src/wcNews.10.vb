@@ -171,6 +171,7 @@ Partial Public Class wcNews
                 doTimerSetRSSNumber = True
                 TimerSetRSSNumber.Stop()
                 If Me.ParentForm Is Nothing Then
+                    doTimerSetRSSNumber = False
                     Exit Sub
                 End If
                 Dim TotalRSSNotReaded As Integer = 0
@@ -221,6 +222,7 @@ Partial Public Class wcNews
                             oSubTreeNode.Text = oSubTreeNode.Name & " (" & TotalNotReaded & ")"
                         Catch ex As Exception
                             DetectErrorMsg(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString & ", " & System.Reflection.MethodBase.GetCurrentMethod().ToString, ex, "")
+                            doTimerSetRSSNumber = False
                             Exit Sub
                         End Try
                     Next

@@ -107,6 +107,7 @@ Partial Public Class wcNews
             Dim strGroup As String = strNewTab
             If strGroup = "N" Then strGroup = ""
             Dim strSectorHighlight As String = TabSectorHighlight
+            If strSectorHighlight = "N" Then strSectorHighlight = ""
             If strSectorHighlight <> "" Then
                 ' Example: strNewTab "6700;A" and highlight "7300;B" give "6700;A|7300;B". When
                 ' strNewTab was "N", the result starts with "|" and the empty entry is skipped

@@ -137,11 +137,9 @@ Partial Public Class wcNews
                                                 If m_Multimedia <> Multimedia.without_multimedia Then
                                                     position = 7
                                                 Else
-                                                    ' Exit Sub leaves the whole method, not just this
-                                                    ' record, so later records are not added and the
-                                                    ' empty-list placeholder is skipped; the Finally
-                                                    ' block still runs.
-                                                    Exit Sub
+                                                    ' Only this record is skipped; the loop goes on
+                                                    ' with the next one.
+                                                    Continue For
                                                 End If
                                         End Select
                                     End If
@@ -201,12 +199,12 @@ Partial Public Class wcNews
                                     ' Hot agency news (position 3) always takes m_HotNewsColor and
                                     ' skips sector, stock and type colouring.
                                     If position = 3 Then
-                                        oListView.ListViewMakeForeColor(PageActive.ListView, int_i, m_HotNewsColor)
+                                        oListView.ListViewMakeForeColor(PageActive.ListView, PageActive.ListView.Items.Count - 1, m_HotNewsColor)
                                     Else
                                         If eachPart(6) <> "" Then
                                             If frmOptionsNews.CheckBox_highlight.Checked Then
                                                 If HashSector.Contains(eachPart(6)) Then
-                                                    oListView.ListViewMakeForeColor(PageActive.ListView, int_i, HashSector(eachPart(6)))
+                                                    oListView.ListViewMakeForeColor(PageActive.ListView, PageActive.ListView.Items.Count - 1, HashSector(eachPart(6)))
                                                     bcolorMatch = True
                                                 End If
 
@@ -219,7 +217,7 @@ Partial Public Class wcNews
                                                 ' HashStock is looked up with the still-encoded
                                                 ' field 0, not the decoded lstrStockCode.
                                                 If HashStock.Contains(eachPart(0)) Then
-                                                    oListView.ListViewMakeForeColor(PageActive.ListView, int_i, HashStock(eachPart(0)))
+                                                    oListView.ListViewMakeForeColor(PageActive.ListView, PageActive.ListView.Items.Count - 1, HashStock(eachPart(0)))
                                                     bcolorMatch = True
                                                 End If
 
@@ -240,7 +238,7 @@ Partial Public Class wcNews
                                                         For Each itemNewsType As String In dictNewsTypeColor.Keys
                                                             If InStr(tempNewsType, itemNewsType, CompareMethod.Text) > 0 Then
                                                                 Dim tempColorNewsType As Color = ColorTranslator.FromHtml(dictNewsTypeColor(itemNewsType))
-                                                                oListView.ListViewMakeForeColor(PageActive.ListView, int_i, tempColorNewsType)
+                                                                oListView.ListViewMakeForeColor(PageActive.ListView, PageActive.ListView.Items.Count - 1, tempColorNewsType)
                                                                 Exit For
                                                             End If
                                                         Next

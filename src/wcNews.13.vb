@@ -102,19 +102,20 @@ Partial Public Class wcNews
                 'Open stream file
                 Dim mySerializer As XmlSerializer = New XmlSerializer(GetType(clsNewsIDList))
 
-                Dim myFileStream As StreamReader = New StreamReader(strXMLPath & "\BCSMsg.xml")
-                Dim myNewsReadID As clsNewsIDList = Nothing
+                Using myFileStream As StreamReader = New StreamReader(strXMLPath & "\BCSMsg.xml")
+                    Dim myNewsReadID As clsNewsIDList = Nothing
 
-                'Call Deserialize method and cast to the object type
-                myNewsReadID = CType(mySerializer.Deserialize(myFileStream), clsNewsIDList)
+                    oListOfReadMsg = New clsNewsIDList
 
-                oListOfReadMsg = New clsNewsIDList
+                    'Call Deserialize method and cast to the object type
+                    myNewsReadID = CType(mySerializer.Deserialize(myFileStream), clsNewsIDList)
 
-                ' The deserialized list replaces the one created on the line above.
-                oListOfReadMsg = myNewsReadID
+                    ' The deserialized list replaces the one created above, which stays when the
+                    ' file does not read.
+                    oListOfReadMsg = myNewsReadID
 
-                'close stream file
-                myFileStream.Close()
+                    'close stream file
+                End Using
 
             Else
                 oListOfReadMsg = New clsNewsIDList
@@ -131,10 +132,10 @@ Partial Public Class wcNews
         Dim customer As String = ""
         Dim s As New StringBuilder
         Dim aid As String
+        ' A request is sent only while FlagGetWs is True. It is cleared in Finally below and
+        ' set again when the reply handler finishes.
+        If FlagGetWs = False Then Exit Sub
         Try
-            ' A request is sent only while FlagGetWs is True. It is cleared in Finally below and
-            ' set again when the reply handler finishes.
-            If FlagGetWs = False Then Exit Sub
 
             'get account from the list 
             If oListAccountId IsNot Nothing Then
@@ -288,7 +289,8 @@ Partial Public Class wcNews
                         ' A row is an announcement when it has at most 7 fields, or at least 14
                         ' with field 7 empty. It reads fields 0 (id), 1 (encoded text), 2 (date),
                         ' 4, 5 (important flag) and 6 (service id). Otherwise a row with at least
-                        ' 17 fields is a trade line order log, and any other row is skipped.
+                        ' 17 fields is a trade line order log (field 17, the account, may be
+                        ' missing), and any other row is skipped.
                         If myLVData2.Length <= 7 OrElse (myLVData2.Length >= 14 AndAlso myLVData2(7).Trim = "") Then
                             img_id = -1
                             If myLVData2(5) = "Y" Then '//important
@@ -352,7 +354,7 @@ Partial Public Class wcNews
 
                             user_id = myLVData2(15)
                             broker_id = myLVData2(16)
-                            account_id = myLVData2(17)
+                            account_id = If(myLVData2.Length > 17, myLVData2(17), "")
                             With item
                                 .title = name
                                 .id = id
@@ -380,7 +382,7 @@ Partial Public Class wcNews
                                         strformat_date = CDate(timestamp).ToString("HH:mm")
                                 End Select
                             Catch ex As Exception
-                                strformat_date = CDate(timestamp).ToString("HH:mm")
+                                If IsDate(timestamp) Then strformat_date = CDate(timestamp).ToString("HH:mm")
                             End Try
 
                             ' The title ends with ";", so splitting on ";" yields the whole
@@ -476,7 +478,7 @@ Partial Public Class wcNews
             xUUID.NewsID = NewID
 
             For Each lvi As ListViewItem In Me.lvBCSNews.Items
-                If lvi.Tag = NewID Then
+                If lvi.Text.Split(";")(0) = NewID Then
                     lvi.SubItems(0).Tag = 1
                     Exit For
                 End If

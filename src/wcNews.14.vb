@@ -20,7 +20,7 @@ Partial Public Class wcNews
             Dim tmpNewsID As New clsNewsID
             tmpNewsID = Nothing
             ' Only Enter (character code 13) acts, and only on the first selected row.
-            If Asc(e.KeyChar) = 13 AndAlso Not lvBCSNews.SelectedItems(0).Text = "" Then
+            If Asc(e.KeyChar) = 13 AndAlso lvBCSNews.SelectedItems.Count > 0 AndAlso Not lvBCSNews.SelectedItems(0).Text = "" Then
                 ' Row text starts with the key followed by ";", such as "B<id>;<datetime>;<lang>"
                 ' from DataInBCS, so the part before the first ";" is the read-tracking ID.
                 strNewsID = lvBCSNews.SelectedItems(0).Text.Split(";")(0)
@@ -53,12 +53,13 @@ Partial Public Class wcNews
         Try
             Dim newsID As String = ""
             Dim tmpNewsID As clsNewsID = Nothing
-            If Asc(e.KeyChar) = 13 AndAlso lvTradeLineOrderLog.SelectedItems(0).Text <> "" Then
+            If Asc(e.KeyChar) = 13 AndAlso lvTradeLineOrderLog.SelectedItems.Count > 0 AndAlso lvTradeLineOrderLog.SelectedItems(0).Text <> "" Then
                 newsID = lvTradeLineOrderLog.SelectedItems(0).Text.Split(";")(0)
-                If newsID <> "" Then
+                If newsID <> "" AndAlso Not oListOfReadMsg.ChkOpenMsg(newsID) Then
                     tmpNewsID = New clsNewsID
                     tmpNewsID.NewsID = newsID
                     oListOfReadMsg.ListOfReadMsg.Add(tmpNewsID)
+                    If oListOfReadMsg.ListOfReadMsg.Count > 1000 Then oListOfReadMsg.ListOfReadMsg.RemoveAt(0)
                     oListOfReadMsg.Save(strXMLPath)
                 End If
                 lvTradeLineOrderLog.SelectedItems(0).SubItems.Item(0).Tag = 1
@@ -197,7 +198,7 @@ Partial Public Class wcNews
                         strTimeFormat = CDate(item.timestamp).ToString("HH:mm")
                     End If
                 Catch ex As Exception
-                    strTimeFormat = CDate(item.timestamp).ToString("HH:mm")
+                    If IsDate(item.timestamp) Then strTimeFormat = CDate(item.timestamp).ToString("HH:mm")
                 End Try
                 ' The key "TRADE_LINE_ORDER_<id>;" ends with ";" so the KeyPress split returns the
                 ' prefix plus the id.
@@ -237,12 +238,12 @@ Partial Public Class wcNews
                         strTimeFormat = CDate(oitem.timestamp).ToString("HH:mm")
                     End If
                 Catch ex As Exception
-                    strTimeFormat = CDate(oitem.timestamp).ToString("HH:mm")
+                    If IsDate(oitem.timestamp) Then strTimeFormat = CDate(oitem.timestamp).ToString("HH:mm")
                 End Try
                 strTitle = dictTradeLineStatus(oitem.status).cmd
                 strTitle = strTitle.Replace("{$SIDE}", strSide)
                 strTitle = strTitle.Replace("{$SYMBOL}", oitem.symbol)
-                strTitle = strTitle.Replace("{$TIMESTAMP}", CDate(oitem.timestamp).ToString("dd/MM/yyyy HH:mm:ss"))
+                strTitle = strTitle.Replace("{$TIMESTAMP}", If(IsDate(oitem.timestamp), CDate(oitem.timestamp).ToString("dd/MM/yyyy HH:mm:ss"), oitem.timestamp))
             Else
                 strTitle = "NOT FOUND MASTER DATA TRADE LINE ORDER STATUS !"
             End If

@@ -215,7 +215,7 @@ Partial Public Class wcNews : Inherits System.Windows.Forms.UserControl
             ' StartGetWs. Only a real change starts a fetch, with the symbol in upper case.
             If (m_FilterSymbol = value) = True Then Exit Property
             m_FilterSymbol = value
-            RaiseEvent StartGetWs(m_FilterSymbol.ToUpper(), "")
+            RaiseEvent StartGetWs(UCase(m_FilterSymbol), "")
         End Set
     End Property
 

@@ -72,11 +72,10 @@ Partial Public Class wcNews
                     Dim SymbolTest() As String = NewsCat.Split(";")
                     'test a prefix
                     If SymbolV <> "" Then
-                        ' NewsCat must hold at least five ";"-separated fields here. With fewer,
-                        ' the index throws, the outer Catch takes it, and the item is never
-                        ' listed. The prefix is added after the symbol filter above, so
+                        ' Only a NewsCat with at least five ";"-separated fields can mark a
+                        ' foreign index. The prefix is added after the symbol filter above, so
                         ' FilterSymbol is compared with the bare symbol.
-                        If CheckNewsCatIsForeignIndexNews(SymbolTest(0), SymbolTest(1), SymbolTest(2), SymbolTest(3), SymbolTest(4)) AndAlso _
+                        If SymbolTest.Length >= 5 AndAlso CheckNewsCatIsForeignIndexNews(SymbolTest(0), SymbolTest(1), SymbolTest(2), SymbolTest(3), SymbolTest(4)) AndAlso _
                             CheckNewsSymbolIsForeignIndexNews(SymbolV) = True Then
                             If SymbolPrefixForeignIndex <> "" Then
                                 SymbolV = SymbolPrefixForeignIndex & SymbolV
@@ -175,7 +174,7 @@ PassCheckCat:
                         Dim bullet As Double
                         ' Bullets 1 to 3 map to sort types 0 to 2. Bullet 4 is multimedia and
                         ' drops the whole item when multimedia is off.
-                        If NewBullet <> 0 Then
+                        If Val(NewBullet) <> 0 Then
                             bullet = Val(NewBullet)
                             If bullet = 1 Then
                                 NewsTypeSortToInt = 0
@@ -248,14 +247,15 @@ PassCheckCat:
                             End If
                             ' Tabs receive the item even when ShowNewsV is False, because the
                             ' symbol, sector, source and category filters only govern the main
-                            ' list. A numeric tab ID is a category code matched as a substring of
-                            ' NewsCat. Any other ID is looked up in dictIndustry.
+                            ' list. A numeric tab ID is a category code matched against the
+                            ' ";"-separated codes of NewsCat. Any other ID is looked up in
+                            ' dictIndustry.
                             If Not ListOfNewTab Is Nothing AndAlso ListOfNewTab.Count > 0 Then
                                 For Each oNewTab As clsNewTab In ListOfNewTab
                                     Dim myKey As String = oNewTab.ID
                                     If myKey <> "" Then
                                         If IsNumeric(myKey) Then
-                                            If InStr(NewsCat, myKey, CompareMethod.Text) Then
+                                            If InStr(";" & NewsCat & ";", ";" & myKey & ";", CompareMethod.Text) Then
                                                 If oNewTab.Create Then
                                                     Dim lst2 As ListViewItem = Nothing
                                                     lst2 = oListView.ListViewDataIn(NewsCat, oNewTab.ListView, NewsTypeSortToInt,
@@ -317,7 +317,7 @@ PassCheckCat:
                                     Dim myKey As String = oNewTab.ID
                                     If myKey <> "" Then
                                         If IsNumeric(myKey) Then
-                                            If InStr(NewsCat, oNewTab.ID, CompareMethod.Text) Then
+                                            If InStr(";" & NewsCat & ";", ";" & oNewTab.ID & ";", CompareMethod.Text) Then
                                                 If oNewTab.Create Then
                                                     lst = oListView.ListViewDataIn(NewsCat, oNewTab.ListView, NewsTypeSortToInt,
                                                         PrefixV + ";" + split1(0) + ";" + SuffixV, News_suffixV, oPage, SymbolV & ";" & NewsSourceClr & ";" & TrackingNum & ";" & NewsId & ";" & SubId)
@@ -351,13 +351,13 @@ PassCheckCat:
                         ' colour is applied, then the stock colour over it. The news type colour
                         ' is used only when neither of those applied.
                         If NewsTypeSortToInt = 3 Then 'hot
-                            oListView.ListViewMakeForeColor(Me.ListView_news, 0, m_HotNewsColor)
+                            If ShowNewsV Then oListView.ListViewMakeForeColor(Me.ListView_news, 0, m_HotNewsColor)
                             If Not ListOfNewTab Is Nothing AndAlso ListOfNewTab.Count > 0 Then
                                 For Each oNewTab As clsNewTab In ListOfNewTab
-                                    ' Tabs are recoloured only when their ID text occurs in
-                                    ' NewsCat. Industry tabs whose ID is not a category code are
-                                    ' therefore left uncoloured.
-                                    If InStr(NewsCat, oNewTab.ID, CompareMethod.Text) Then
+                                    ' Tabs are recoloured only when their ID is one of the codes
+                                    ' in NewsCat. Industry tabs whose ID is not a category code
+                                    ' are therefore left uncoloured.
+                                    If InStr(";" & NewsCat & ";", ";" & oNewTab.ID & ";", CompareMethod.Text) Then
                                         If oNewTab.Create Then
                                             oListView.ListViewMakeForeColor(oNewTab.ListView, 0, m_HotNewsColor)
                                         End If
@@ -371,12 +371,12 @@ PassCheckCat:
                                 ' is checked. The news type colour below ignores that option.
                                 If frmOptionsNews.CheckBox_highlight.Checked Then
                                     If HashSector.Contains(SectorV) = True Then
-                                        oListView.ListViewMakeForeColor(Me.ListView_news, 0,
+                                        If ShowNewsV Then oListView.ListViewMakeForeColor(Me.ListView_news, 0,
                                                                         CType(HashSector(SectorV), Color))
 
                                         If Not ListOfNewTab Is Nothing AndAlso ListOfNewTab.Count > 0 Then
                                             For Each oNewTab As clsNewTab In ListOfNewTab
-                                                If InStr(NewsCat, oNewTab.ID, CompareMethod.Text) Then
+                                                If InStr(";" & NewsCat & ";", ";" & oNewTab.ID & ";", CompareMethod.Text) Then
                                                     If oNewTab.Create Then
                                                         oListView.ListViewMakeForeColor(oNewTab.ListView, 0, CType(HashSector(SectorV), Color))
                                                     End If
@@ -391,10 +391,10 @@ PassCheckCat:
                             If SymbolV <> "" Then
                                 If frmOptionsNews.CheckBox_highlight.Checked Then
                                     If HashStock.Contains(SymbolV) = True Then
-                                        oListView.ListViewMakeForeColor(Me.ListView_news, 0, CType(HashStock(SymbolV), Color))
+                                        If ShowNewsV Then oListView.ListViewMakeForeColor(Me.ListView_news, 0, CType(HashStock(SymbolV), Color))
                                         If Not ListOfNewTab Is Nothing AndAlso ListOfNewTab.Count > 0 Then
                                             For Each oNewTab As clsNewTab In ListOfNewTab
-                                                If InStr(NewsCat, oNewTab.ID, CompareMethod.Text) Then
+                                                If InStr(";" & NewsCat & ";", ";" & oNewTab.ID & ";", CompareMethod.Text) Then
                                                     If oNewTab.Create Then
                                                         oListView.ListViewMakeForeColor(oNewTab.ListView, 0, CType(HashStock(SymbolV), Color))
                                                     End If
@@ -418,10 +418,10 @@ PassCheckCat:
                                                 ' the Catch leaves the default colour.
                                                 If InStr(catSrc, keyID, CompareMethod.Text) > 0 Then
                                                     Dim theColor As Color = ColorTranslator.FromHtml(dictNewsTypeColor(keyID))
-                                                    oListView.ListViewMakeForeColor(Me.ListView_news, 0, theColor)
+                                                    If ShowNewsV Then oListView.ListViewMakeForeColor(Me.ListView_news, 0, theColor)
                                                     If Not ListOfNewTab Is Nothing AndAlso ListOfNewTab.Count > 0 Then
                                                         For Each oNewTab As clsNewTab In ListOfNewTab
-                                                            If InStr(NewsCat, oNewTab.ID, CompareMethod.Text) Then
+                                                            If InStr(";" & NewsCat & ";", ";" & oNewTab.ID & ";", CompareMethod.Text) Then
                                                                 If oNewTab.Create Then
                                                                     oListView.ListViewMakeForeColor(oNewTab.ListView, 0, theColor)
                                                                 End If
@@ -452,11 +452,11 @@ PassCheckCat:
                     End Try
                     ListView_news.ResumeLayout(True)
 
-                    ' Only created tabs whose ID occurs in NewsCat are resumed, the same match
-                    ' used when adding to them.
+                    ' Only created tabs whose ID is one of the codes in NewsCat are resumed, the
+                    ' same match used when adding to them.
                     If Not ListOfNewTab Is Nothing AndAlso ListOfNewTab.Count > 0 Then
                         For Each oNewTab As clsNewTab In ListOfNewTab
-                            If InStr(NewsCat, oNewTab.ID, CompareMethod.Text) Then
+                            If InStr(";" & NewsCat & ";", ";" & oNewTab.ID & ";", CompareMethod.Text) Then
                                 If oNewTab.Create Then
                                     oNewTab.ListView.ResumeLayout(True)
                                 End If

@@ -112,11 +112,9 @@ Partial Public Class wcNews
                                                 If (m_Multimedia <> Multimedia.without_multimedia) Then
                                                     iIconIdx = 7
                                                 Else
-                                                    ' A type-4 record while multimedia is excluded ends
-                                                    ' the whole load here, so later records are not
-                                                    ' listed and the placeholder row below is not added;
-                                                    ' the Finally block still runs.
-                                                    Exit Sub
+                                                    ' A type-4 record while multimedia is excluded is
+                                                    ' skipped; the loop goes on with the next one.
+                                                    Continue For
                                                 End If
                                         End Select
                                     End If
@@ -165,8 +163,7 @@ Partial Public Class wcNews
                                         strCode = _arr1(14).Trim
                                     End If
                                     ' Each record's row is built before it is coloured, and the
-                                    ' colour calls address it by int_i, its position in the split
-                                    ' record list.
+                                    ' colour calls address it as the last row of the list.
                                     oListView.ListViewMakeRow(_arr1(5), ListView_news, iIconIdx, _arr1(3) & ";" & Arr2(0) & ";" & _arr1(7), strCountryCode & ";" & strSourceName & ";" & strSign & ";" & strTicker & ";" & strCode, strSubItem)
 
                                     ' Colour precedence: stock-tagged rows always get the hot-news
@@ -174,7 +171,7 @@ Partial Public Class wcNews
                                     ' (which wins if both match), and the news-type colour only
                                     ' when neither highlight applied.
                                     If iIconIdx = 3 Then
-                                        oListView.ListViewMakeForeColor(ListView_news, int_i, m_HotNewsColor)
+                                        oListView.ListViewMakeForeColor(ListView_news, ListView_news.Items.Count - 1, m_HotNewsColor)
 
                                     Else
                                         bFilterAuto = False
@@ -184,7 +181,7 @@ Partial Public Class wcNews
                                             ' only the news-type colour.
                                             If ModuleNews.frmOptionsNews.CheckBox_highlight.Checked Then
                                                 If HashSector.Contains(_arr1(6)) Then
-                                                    oListView.ListViewMakeForeColor(ListView_news, int_i, HashSector(_arr1(6)))
+                                                    oListView.ListViewMakeForeColor(ListView_news, ListView_news.Items.Count - 1, HashSector(_arr1(6)))
                                                     bFilterAuto = True
                                                 End If
                                             End If
@@ -192,7 +189,7 @@ Partial Public Class wcNews
                                         If oEncryptDecrypt.Decode(_arr1(0)) <> "" Then
                                             If ModuleNews.frmOptionsNews.CheckBox_highlight.Checked Then
                                                 If HashStock.Contains(oEncryptDecrypt.Decode(_arr1(0))) Then
-                                                    oListView.ListViewMakeForeColor(ListView_news, int_i, HashStock(oEncryptDecrypt.Decode(_arr1(0))))
+                                                    oListView.ListViewMakeForeColor(ListView_news, ListView_news.Items.Count - 1, HashStock(oEncryptDecrypt.Decode(_arr1(0))))
                                                     bFilterAuto = True
                                                 End If
                                             End If
@@ -210,7 +207,7 @@ Partial Public Class wcNews
                                                         For Each key As String In dictNewsTypeColor.Keys
                                                             If InStr(strColorMethod, key, CompareMethod.Text) > 0 Then
                                                                 objColor = ColorTranslator.FromHtml(dictNewsTypeColor.Item(key))
-                                                                oListView.ListViewMakeForeColor(ListView_news, int_i, objColor)
+                                                                oListView.ListViewMakeForeColor(ListView_news, ListView_news.Items.Count - 1, objColor)
                                                                 Exit For
                                                             End If
                                                         Next
@@ -489,7 +486,7 @@ Partial Public Class wcNews
             Dim objcolor As Color
             objcolor = Nothing
             If Not strSymbol = "" Then
-                If Not TempHashStock.Contains(strSymbol) Then
+                If Not TempHashStock.Contains(strSymbol.ToUpper) Then
                     strSymbol_tmp = strSymbol.ToUpper
                     If ColorDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then ' show dialog form
                         objcolor = ColorDialog1.Color

@@ -264,10 +264,10 @@ Partial Public Class wcNews
 
             StrSearchStock = StrSearchStock.Trim
             ' "&" would split the query string, so it is replaced in both the symbol and the
-            ' keyword before they are put in the URL.
+            ' keyword, which are then escaped in the URL.
             StrSearchStock = StrSearchStock.Replace("&", "'and'")
             strKeyword = strKeyword.Replace("&", "'and'")
-            StrUrlPage = MainWebUrl & Me.strStockInsightPath & "?symbol=" & StrSearchStock & "&title=" & strKeyword & "&limited=" & strLimited & "&user_id=" & UserId
+            StrUrlPage = MainWebUrl & Me.strStockInsightPath & "?symbol=" & Uri.EscapeDataString(StrSearchStock) & "&title=" & Uri.EscapeDataString(strKeyword) & "&limited=" & strLimited & "&user_id=" & UserId
 
             ' Any page still loading is cancelled before the new navigation.
             WebBrowser1.Stop()

@@ -37,6 +37,20 @@ Public Class BrokerTests
     End Sub
 
     <Fact>
+    Public Sub AnOrderRowWithoutItsAccountIsListedWithTheMessages()
+        Dim strFile As String = Path.Combine(strDataDir, "bcs.txt")
+        Dim strOld As String = File.ReadAllText(strFile)
+        File.AppendAllText(strFile, vbLf & "3004;Order placed;D-0 23:59:00;12;E;N;4;A100300;SCB;B;120.00;100;O;23:59:00;0;user12;BRK1" & vbLf)
+        Try
+            Dim oNews As wcNews = NewBroker()
+            Assert.True(WaitFor(Function() Find(Of ListView)(oNews, "lvBCSNews").Items.Count = 10))
+            Assert.Equal({"Order placed"}, Rows(GetType(wcNews).GetProperty("lvTradeLineOrderLog", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(oNews)))
+        Finally
+            File.WriteAllText(strFile, strOld)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AFailedBrokerRequestIsAskedAgain()
         Dim strFile As String = Path.Combine(strDataDir, "bcs.txt")
         File.Move(strFile, strFile & ".off")
@@ -108,10 +122,11 @@ Public Class BrokerTests
         Assert.True(Run(Function() lv.Visible))
         Dim strDay As String = Now.ToString("yyyy-MM-dd")
         Dim Order = Function(strId As String, strSymbol As String, strSide As String, strStatus As String, strTime As String) oNews.InitializeTradeLineOrderTitle(New NewsBarTradeLineItem With {.id = strId, .symbol = strSymbol, .side = strSide, .status = strStatus, .timestamp = strDay & " " & strTime})
-        Run(Sub() oNews.InitializeTradeLineOrder(New List(Of NewsBarTradeLineItem) From {Order("1", "PTT", "B", "M", "09:00:00"), Order("2", "AOT", "S", "M", "11:00:00"), Order("3", "SCB", "B", "X", "10:00:00")}))
-        Assert.True(WaitFor(Function() lv.Items.Count = 3))
+        Run(Sub() oNews.InitializeTradeLineOrder(New List(Of NewsBarTradeLineItem) From {Order("1", "PTT", "B", "M", "09:00:00"), Order("2", "AOT", "S", "M", "11:00:00"), Order("3", "SCB", "B", "X", "10:00:00"),
+                                                                                      New NewsBarTradeLineItem With {.id = "5", .title = "Order 5 pending", .timestamp = "pending"}}))
+        Assert.True(WaitFor(Function() lv.Items.Count = 4))
         Run(Sub() oNews.AddTradeLineOrder(Order("4", "KBANK", "S", "M", "12:00:00")))
-        Assert.Equal({"SELL KBANK matched at " & Now.ToString("dd/MM/yyyy") & " 12:00:00", "SELL AOT matched at " & Now.ToString("dd/MM/yyyy") & " 11:00:00",
+        Assert.Equal({"SELL KBANK matched at " & Now.ToString("dd/MM/yyyy") & " 12:00:00", "Order 5 pending", "SELL AOT matched at " & Now.ToString("dd/MM/yyyy") & " 11:00:00",
                       "NOT FOUND MASTER DATA TRADE LINE ORDER STATUS !", "BUY PTT matched at " & Now.ToString("dd/MM/yyyy") & " 09:00:00"}, Rows(lv))
         Run(Sub()
                 lv.Items(0).Selected = True

@@ -137,11 +137,29 @@ Public Class NewsTabTests
                 oNews.DataIn("")
                 oNews.DataIn("NH#no date")
                 oNews.DataIn(NewsMsg("09:00:04", "Live AOT news", "SET", "AOT", "TRANS", "1001"))
+                oNews.DataIn(NewsMsg("09:00:05", "Hot news filtered out", "SET", "PTT", "ENERG", "6700"))
+                oNews.DataIn(NewsMsg("09:00:06", "Without a bullet", "SET", "AOT", "TRANS", "1001", ""))
+                oNews.DataIn(NewsMsg("09:00:07", "One category field", "SET", "AOT", "TRANS", "1001").Replace("1001;;;;", "1001"))
+                oNews.FilterSymbol = Nothing
+                oNews.DataIn(NewsMsg("09:00:08", "Any symbol again", "SET", "PTT", "ENERG", "1001"))
             End Sub)
         Dim arrRows = Rows(lv)
         Assert.Equal(50, arrRows.Count)
-        Assert.Equal("09:00:04  SET  [ AOT ]  Live AOT news", arrRows(0))
-        Assert.Equal("09:00:01  SET  [ PTT ]  Live hot news", arrRows(1))
+        Assert.Equal({"09:00:08  SET  [ PTT ]  Any symbol again", "09:00:07  SET  [ AOT ]  One category field", "09:00:06  SET  [ AOT ]  Without a bullet",
+                      "09:00:04  SET  [ AOT ]  Live AOT news", "09:00:01  SET  [ PTT ]  Live hot news"}, arrRows.Take(5))
+        Assert.NotEqual(Color.Red, Run(Function() lv.Items(3).ForeColor))
+        Assert.Equal(Color.Red, Run(Function() lv.Items(4).ForeColor))
+    End Sub
+
+    <Fact>
+    Public Sub APageListsEveryRecordItCanShowAndColoursItsOwnRow()
+        Dim strDay As String = Now.ToString("yyyy-MM-dd")
+        Run(Sub()
+                oNews.MultimediaType = Multimedia.without_multimedia
+                oNews.AsignNews_to_ListView(String.Join(",,", {"#Plain#" & strDay & " 09:00:00#1#SET#1001##S1#T##1", " ",
+                    "#Video#" & strDay & " 09:01:00#2#SET#1001##S2#T##4", "#Hot#" & strDay & " 09:02:00#3#SET#6700##S3#T##1"}) & "|1")
+            End Sub)
+        Assert.Equal({"09:00:00  SET  [ - ]  Plain", "09:02:00  SET  [ - ]  Hot"}, Rows(lv))
         Assert.Equal(Color.Red, Run(Function() lv.Items(1).ForeColor))
     End Sub
 

@@ -164,10 +164,11 @@ Public Module TestHost
     End Function
 
     ''' <summary>
-    ''' Opens the options dialog with its button. It is shown modal, so the click is posted.
+    ''' Opens the options dialog with its button, once the last ShowDialog has returned. It is
+    ''' shown modal, so the click is posted.
     ''' </summary>
     Public Sub OpenDialog(ByVal oNews As wcNews)
-        Assert.True(WaitFor(Function() Not frmOptionsNews.Visible))
+        Assert.True(WaitFor(Function() Not frmOptionsNews.Visible AndAlso Not frmOptionsNews.Modal))
         Run(Sub() oNews.BeginInvoke(Sub() Find(Of Button)(oNews, "Button_option").PerformClick()))
         Assert.True(WaitFor(Function() frmOptionsNews.Visible))
     End Sub

@@ -88,8 +88,9 @@ Public Class TopicTabTests
                 oNews.DataIn(NewsMsg("16:30:00", "Stock news for SCB", "SET", "SCB", "BANK", "6700"))
                 oNews.DataIn(NewsMsg("16:31:00", "Bank sector news", "SET", "KBANK", "BANK", "1001"))
                 oNews.DataIn(NewsMsg("16:32:00", "Energy news", "SET", "PTT", "ENERG", "1001"))
+                oNews.DataIn(NewsMsg("16:33:00", "Another category", "SET", "PTT", "ENERG", "67001"))
             End Sub)
-        Assert.Equal({"ALL News(3)", "Stock(1)", "Foreign", "Banks(2)"}, Run(Function() tc.TabPages.Cast(Of TabPage).Take(4).Select(Function(p) p.Text).ToArray()))
+        Assert.Equal({"ALL News(4)", "Stock(1)", "Foreign", "Banks(2)"}, Run(Function() tc.TabPages.Cast(Of TabPage).Take(4).Select(Function(p) p.Text).ToArray()))
         Assert.Equal("16:30:00  SET  [ SCB ]  Stock news for SCB", Rows(Run(Function() CType(tc.TabPages(1).Controls("ListView_news1"), ListView)))(0))
     End Sub
 End Class
