@@ -12,14 +12,12 @@ Partial Public Class wcNews
     ''' layouts.
     ''' </summary>
     Public Sub LoadControl()
-        Dim msg As String
-        Dim sql As String
+        Dim strTmp As String
 
         Try
             If Not Loaded Then
 
-                msg = ""
-                sql = ""
+                strTmp = ""
                 ' Order-log mode: only the order-log tab stays and the insight panel is collapsed.
                 ' The options dialog and the news query are not touched in this branch.
                 If IsSupportTradLineOrderLog Then
@@ -175,12 +173,12 @@ Partial Public Class wcNews
                     SetButtonLanguage(True)
 
                     oTopicNews.SetValueStrTemp()
-                    msg = CStr(oTopicNews.GetStrtemp)
+                    strTmp = oTopicNews.GetStrtemp
 
                     Call SaveDateTimePage()
 
                     '*** 2013-10-28 Application Request : change to paging ***
-                    GetNewsSQL(msg)
+                    GetNewsSQL(strTmp)
 
                     ListView_news.ForeColor = m_FontColor
                     ListViewRSS.ForeColor = m_FontColor
@@ -242,11 +240,6 @@ Partial Public Class wcNews
     Public Sub CheckingTypeDate()
         Try
             If ModuleNews.frmOptionsNews.RadioButton_date_Today.Checked Then
-                ModuleNews.frmOptionsNews.DateTimePicker_start.Enabled = False
-                ModuleNews.frmOptionsNews.DateTimePicker_end.Enabled = False
-                ModuleNews.frmOptionsNews.NumericUpDown_number.Enabled = False
-                ModuleNews.frmOptionsNews.ComboBox_time.Enabled = False
-
                 ModuleNews.frmOptionsNews.DateTimePicker_start.Enabled = False
                 ModuleNews.frmOptionsNews.DateTimePicker_end.Enabled = False
                 ModuleNews.frmOptionsNews.NumericUpDown_number.Enabled = False
@@ -445,14 +438,13 @@ Partial Public Class wcNews
 
     Private Sub SetHighlightSector()
         Dim strHighLightSector() As String
-        Dim highlightSource() As String
+        Dim strSectorEntry() As String
         Dim strSector As String = ""
-        Dim Value As String
         Dim h, i, m, n As Integer
 
         Try
             strHighLightSector = Nothing
-            highlightSource = Nothing
+            strSectorEntry = Nothing
             strSector = ""
             strHighLightSector = Split(m_HighLightSector, ";")
 
@@ -489,33 +481,31 @@ Partial Public Class wcNews
             If Not SupportTfexOnly Then
                 For n = 0 To strHighLightSector.Length - 1
                     ' Each entry is "code,colour" with an HTML colour, e.g.
-                    ' "S1,#FF0000;S2,#0000FF". An entry with no comma makes highlightSource(1)
+                    ' "S1,#FF0000;S2,#0000FF". An entry with no comma makes strSectorEntry(1)
                     ' throw and stops the loop. The empty entry from a trailing ";" is skipped by
                     ' the check below.
-                    highlightSource = Split(strHighLightSector(n), ",")
-                    If highlightSource(0) <> "" Then
+                    strSectorEntry = Split(strHighLightSector(n), ",")
+                    If strSectorEntry(0) <> "" Then
                         ' For a repeated code the first colour stays in HashSector, while the tree
                         ' nodes take the colour of the last entry.
-                        If Not (HashSector.Contains(highlightSource(0))) Then
-                            HashSector.Add(highlightSource(0), ColorTranslator.FromHtml(highlightSource(1)))
+                        If Not (HashSector.Contains(strSectorEntry(0))) Then
+                            HashSector.Add(strSectorEntry(0), ColorTranslator.FromHtml(strSectorEntry(1)))
                         End If
                         ' Nodes(key) gives Nothing for a code missing from the tree, and setting
                         ' ForeColor on it then throws. The catch below ends the loop, so later
                         ' entries are neither stored nor coloured.
-                        ModuleNews.frmOptionsNews.TreeView_highlight_eng.Nodes(highlightSource(0)).ForeColor = ColorTranslator.FromHtml(highlightSource(1))
-                        ModuleNews.frmOptionsNews.TreeView_highlight_th.Nodes(highlightSource(0)).ForeColor = ColorTranslator.FromHtml(highlightSource(1))
+                        ModuleNews.frmOptionsNews.TreeView_highlight_eng.Nodes(strSectorEntry(0)).ForeColor = ColorTranslator.FromHtml(strSectorEntry(1))
+                        ModuleNews.frmOptionsNews.TreeView_highlight_th.Nodes(strSectorEntry(0)).ForeColor = ColorTranslator.FromHtml(strSectorEntry(1))
                     End If
                 Next
             End If
 
-            Value = ""
             ' Builds the checked list as "'S1';'S2'" from the stored codes.
             For Each Key As String In HashSector.Keys
-                Value = Key
                 If strSector = "" Then
-                    strSector = "'" & Value & "'"
+                    strSector = "'" & Key & "'"
                 Else
-                    strSector = strSector & ";" & "'" & Value & "'"
+                    strSector = strSector & ";" & "'" & Key & "'"
                 End If
             Next
 
@@ -534,7 +524,7 @@ Partial Public Class wcNews
     Private Sub SetHighlightStock()
         Dim i As Integer
         Dim strStockHighlight() As String
-        Dim highlightStock() As String
+        Dim strStockEntry() As String
 
         Try
             i = 0
@@ -545,17 +535,17 @@ Partial Public Class wcNews
             For i = 0 To strStockHighlight.Length - 1
                 ' Same "code,colour;..." format as the sector highlight. An entry without a comma
                 ' throws and ends the loop.
-                highlightStock = Split(strStockHighlight(i), ",")
+                strStockEntry = Split(strStockHighlight(i), ",")
 
-                If Not highlightStock(0) = "" Then
+                If Not strStockEntry(0) = "" Then
                     ' HashStock is not cleared here, unlike the list, so stocks from an earlier
                     ' call keep their colour. A repeated code keeps its first colour but still
                     ' gets a list row each time.
-                    If Not HashStock.Contains(highlightStock(0)) Then
-                        HashStock.Add(highlightStock(0), ColorTranslator.FromHtml(highlightStock(1)))
+                    If Not HashStock.Contains(strStockEntry(0)) Then
+                        HashStock.Add(strStockEntry(0), ColorTranslator.FromHtml(strStockEntry(1)))
                     End If
 
-                    oListView.ListViewMakeRow("", ModuleNews.frmOptionsNews.ListView_stock, 0, highlightStock(0), highlightStock(0))
+                    oListView.ListViewMakeRow("", ModuleNews.frmOptionsNews.ListView_stock, 0, strStockEntry(0), strStockEntry(0))
                 End If
             Next
 

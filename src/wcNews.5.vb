@@ -7,30 +7,15 @@ Imports System.ComponentModel
 Partial Public Class wcNews
     Inherits System.Windows.Forms.UserControl
 
-#Region "controls"
-#End Region
-
-#Region "highlight"
-#End Region
-
-
-#Region "New Contr01"
-#End Region
-
-#Region "News.xlst"
-#End Region
-
 #Region "News.xslt"
     Sub GetNewsSQL(ByVal strTmp As String)
         Try
 
-            Dim strShowProcress As String
             If Me.FlagGetWs = True Then
-                strShowProcress = "TRUE"
 
                 ' strTmp is passed ByVal, so the caller's string keeps its old value. For example
                 ' "abc" is sent as "abc|TRUE".
-                strTmp += "|" & strShowProcress
+                strTmp += "|TRUE"
 
                 If Not (PageActive Is Nothing) AndAlso bNewTabActive Then
                     ' An active extra tab uses its own service client, so its reply is handled
@@ -160,16 +145,16 @@ Partial Public Class wcNews
             'sector
             For Each oNode As TreeNode In frmOptionsNews.TreeView_sector_eng.Nodes
                 If oNode.Nodes.Count > 0 Then
-                    For Each oNode0 As TreeNode In oNode.Nodes
-                        oNode0.Checked = False
+                    For Each oChildNode As TreeNode In oNode.Nodes
+                        oChildNode.Checked = False
                     Next
                 End If
                 oNode.Checked = False
             Next
             For Each oNode As TreeNode In frmOptionsNews.TreeView_sector_th.Nodes
                 If oNode.Nodes.Count > 0 Then
-                    For Each oNode0 As TreeNode In oNode.Nodes
-                        oNode0.Checked = False
+                    For Each oChildNode As TreeNode In oNode.Nodes
+                        oChildNode.Checked = False
                     Next
                 End If
                 oNode.Checked = False
@@ -177,16 +162,16 @@ Partial Public Class wcNews
             'Category
             For Each oNode As TreeNode In frmOptionsNews.TreeView_category_eng.Nodes
                 If oNode.Nodes.Count > 0 Then
-                    For Each oNode0 As TreeNode In oNode.Nodes
-                        oNode0.Checked = False
+                    For Each oChildNode As TreeNode In oNode.Nodes
+                        oChildNode.Checked = False
                     Next
                 End If
                 oNode.Checked = False
             Next
             For Each oNode As TreeNode In frmOptionsNews.TreeView_category_th.Nodes
                 If oNode.Nodes.Count > 0 Then
-                    For Each oNode0 As TreeNode In oNode.Nodes
-                        oNode0.Checked = False
+                    For Each oChildNode As TreeNode In oNode.Nodes
+                        oChildNode.Checked = False
                     Next
                 End If
                 oNode.Checked = False
@@ -203,11 +188,11 @@ Partial Public Class wcNews
             ' works on these copies, not on HashStock and HashSector.
             Me.TempHashStock.Clear()
             Me.TempHashSector.Clear()
-            For Each TmpStr1 As String In HashStock.Keys
-                TempHashStock.Add(TmpStr1, HashStock.Item(TmpStr1))
+            For Each strKey As String In HashStock.Keys
+                TempHashStock.Add(strKey, HashStock.Item(strKey))
             Next
-            For Each TmpStr1 As String In HashSector.Keys
-                TempHashSector.Add(TmpStr1, HashSector.Item(TmpStr1))
+            For Each strKey As String In HashSector.Keys
+                TempHashSector.Add(strKey, HashSector.Item(strKey))
             Next
             Me.SetHighlightStock()
             Me.SetHighlightSector()
@@ -309,19 +294,17 @@ Partial Public Class wcNews
             ' FlagHighLight stays False while the radio buttons and trees are loaded from the
             ' stored values. It turns True only after that.
             FlagHighLight = True
-            Dim StrTmp As String
-            Dim ArrStr() As String
-            Dim ArrStr2() As String
-            StrTmp = m_HighLightStock
+            Dim strStockEntry() As String
+            Dim strStockHighlight() As String
             ' m_HighLightStock holds entries split by ";", each "name,htmlColor". The i-th entry
             ' colors row i of ListView_stock, so "A,#FF0000;;B,Blue" colors rows 0 and 2. An empty
             ' entry is skipped but still uses up its row index. A non-empty entry with no comma
             ' throws, and the outer handler ends the method before the dialog opens.
-            ArrStr2 = Split(StrTmp, ";")
-            For i As Integer = 0 To ArrStr2.Length - 1
-                ArrStr = Split(ArrStr2(i), ",")
-                If ArrStr(0) <> "" Then
-                    Me.oListView.ListViewMakeForeColor(frmOptionsNews.ListView_stock, i, System.Drawing.ColorTranslator.FromHtml(ArrStr(1)))
+            strStockHighlight = Split(m_HighLightStock, ";")
+            For i As Integer = 0 To strStockHighlight.Length - 1
+                strStockEntry = Split(strStockHighlight(i), ",")
+                If strStockEntry(0) <> "" Then
+                    Me.oListView.ListViewMakeForeColor(frmOptionsNews.ListView_stock, i, System.Drawing.ColorTranslator.FromHtml(strStockEntry(1)))
                 End If
             Next
 

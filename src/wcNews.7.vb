@@ -9,10 +9,6 @@ Imports System.ComponentModel
 Partial Public Class wcNews
     Inherits System.Windows.Forms.UserControl
 
-#Region "Members"
-
-#End Region
-
     ''' <summary>
     ''' Parses one broadcast line and routes it to the main list and to the category tabs. Only "NH"
     ''' messages are handled. Empty text, or FlagGetWs being False, drops the line. Any exception
@@ -22,16 +18,16 @@ Partial Public Class wcNews
         Try
             If (text = "" Or FlagGetWs = False) Then Exit Sub
             Dim DateV, TVC, PrefixV, SuffixV, SymbolV, SectorV, SymbolSuffixV, _
-            NewsCat, News_suffixV, newsSourceV, NewBullet As String
+            NewsCat, SubItemV, newsSourceV, NewBullet As String
             PrefixV = ""
             DateV = ""
-            Dim NewsSourceClr As String = ""
+            Dim NewsSourceName As String = ""
             TVC = ""
             newsSourceV = ""
             SymbolV = ""
             SectorV = ""
             SymbolSuffixV = ""
-            News_suffixV = ""
+            SubItemV = ""
             ' Category codes that mark special news types. Each one sets the sort type when it
             ' occurs anywhere in NewsCat.
             Dim IdSymboltxt As String = "6700"
@@ -69,13 +65,13 @@ Partial Public Class wcNews
                     End If
                 End If
                 If SymbolV <> "" Then
-                    Dim SymbolTest() As String = NewsCat.Split(";")
+                    Dim CatList() As String = NewsCat.Split(";")
                     'test a prefix
                     If SymbolV <> "" Then
                         ' Only a NewsCat with at least five ";"-separated fields can mark a
                         ' foreign index. The prefix is added after the symbol filter above, so
                         ' FilterSymbol is compared with the bare symbol.
-                        If SymbolTest.Length >= 5 AndAlso CheckNewsCatIsForeignIndexNews(SymbolTest(0), SymbolTest(1), SymbolTest(2), SymbolTest(3), SymbolTest(4)) AndAlso _
+                        If CatList.Length >= 5 AndAlso CheckNewsCatIsForeignIndexNews(CatList(0), CatList(1), CatList(2), CatList(3), CatList(4)) AndAlso _
                             CheckNewsSymbolIsForeignIndexNews(SymbolV) = True Then
                             If SymbolPrefixForeignIndex <> "" Then
                                 SymbolV = SymbolPrefixForeignIndex & SymbolV
@@ -117,12 +113,12 @@ Partial Public Class wcNews
                             If NewsCat <> "" Then
                                 ArrNewCat = NewsCat.Split(";")
                             End If
-                            For i0 = 0 To ArrNewCat.Length - 1
+                            For i = 0 To ArrNewCat.Length - 1
                                 ' Codes are wrapped in quotes so that a filter such as "'10','25'"
                                 ' does not accept category 1 or 100. An empty NewsCat leaves
                                 ' ArrNewCat as Nothing. The exception that follows is swallowed
                                 ' and ShowNewsV stays True, so uncategorised items pass.
-                                If InStr(Category, "'" & ArrNewCat(i0) & "'", CompareMethod.Text) > 0 Then
+                                If InStr(Category, "'" & ArrNewCat(i) & "'", CompareMethod.Text) > 0 Then
                                     GoTo PassCheckCat
                                 End If
                             Next
@@ -139,8 +135,8 @@ Partial Public Class wcNews
                             ArrNewCat = NewsCat.Split(";")
                         End If
                         Dim TFEXCat As String = oTopicNews.InitialNewsCategory()
-                        For i0 = 0 To ArrNewCat.Length - 1
-                            If InStr(TFEXCat, "'" & ArrNewCat(i0) & "'", CompareMethod.Text) > 0 Then
+                        For i = 0 To ArrNewCat.Length - 1
+                            If InStr(TFEXCat, "'" & ArrNewCat(i) & "'", CompareMethod.Text) > 0 Then
                                 GoTo PassCheckCat
                             End If
                         Next
@@ -156,11 +152,11 @@ PassCheckCat:
                 ' space is shown, for example "d 10:15:00" gives "10:15:00". A date with no space
                 ' throws and the item is dropped.
                 If Trim(DateV) <> "" Then
-                    Dim split1() As String = Split(DateV, " ")
-                    DateV = split1(1)
-                    NewsSourceClr = ""
+                    Dim ArrDateTime() As String = Split(DateV, " ")
+                    DateV = ArrDateTime(1)
+                    NewsSourceName = ""
                     If newsSourceV <> "" Then
-                        NewsSourceClr = oSource.CheckSource(newsSourceV)
+                        NewsSourceName = oSource.CheckSource(newsSourceV)
                     End If
                     If SymbolV <> "" Then
                         SymbolSuffixV = "[ " + SymbolV + " ]"
@@ -216,7 +212,7 @@ PassCheckCat:
 
                         ' For example "10:15:00  <source>  [ ABC ]  <TVC>". When there is no
                         ' symbol, "[ - ]" is shown instead.
-                        News_suffixV = DateV + "  " + NewsSourceClr + "  " + SymbolSuffixV + "  " + TVC
+                        SubItemV = DateV + "  " + NewsSourceName + "  " + SymbolSuffixV + "  " + TVC
 
                         ' Paired with ResumeLayout after the inner Try, so layout resumes even
                         ' when adding the item fails.
@@ -229,7 +225,7 @@ PassCheckCat:
                         If m_Flash Then
                             If ShowNewsV = True Then
                                 lst = oListView.ListViewDataIn(NewsCat, Me.ListView_news, NewsTypeSortToInt,
-                                        PrefixV + ";" + split1(0) + ";" + SuffixV, News_suffixV, oPage, SymbolV & ";" & NewsSourceClr & ";" & TrackingNum & ";" & NewsId & ";" & SubId)
+                                        PrefixV + ";" + ArrDateTime(0) + ";" + SuffixV, SubItemV, oPage, SymbolV & ";" & NewsSourceName & ";" & TrackingNum & ";" & NewsId & ";" & SubId)
 
                                 lst.BackColor = m_BgColor
                                 Dim objtm As New System.Timers.Timer
@@ -259,7 +255,7 @@ PassCheckCat:
                                                 If oNewTab.Create Then
                                                     Dim lst2 As ListViewItem = Nothing
                                                     lst2 = oListView.ListViewDataIn(NewsCat, oNewTab.ListView, NewsTypeSortToInt,
-                                                         PrefixV + ";" + split1(0) + ";" + SuffixV, News_suffixV, oPage, SymbolV & ";" & NewsSourceClr & ";" & TrackingNum & ";" & NewsId & ";" & SubId)
+                                                         PrefixV + ";" + ArrDateTime(0) + ";" + SuffixV, SubItemV, oPage, SymbolV & ";" & NewsSourceName & ";" & TrackingNum & ";" & NewsId & ";" & SubId)
                                                     Dim objtm2 As New System.Timers.Timer
                                                     Dim oFlash2 As New clsFlash(lst2, m_BgColor, m_FlashColor)
                                                     objtm2.Enabled = True
@@ -281,7 +277,7 @@ PassCheckCat:
                                             If sectNews <> "" AndAlso dictIndustry(myKey).Contains(sectNews) Then
                                                 Dim lst2 As ListViewItem = Nothing
                                                 lst2 = oListView.ListViewDataIn(NewsCat, oNewTab.ListView, NewsTypeSortToInt,
-                                                     PrefixV + ";" + split1(0) + ";" + SuffixV, News_suffixV, oPage, SymbolV & ";" & NewsSourceClr & ";" & TrackingNum & ";" & NewsId & ";" & SubId)
+                                                     PrefixV + ";" + ArrDateTime(0) + ";" + SuffixV, SubItemV, oPage, SymbolV & ";" & NewsSourceName & ";" & TrackingNum & ";" & NewsId & ";" & SubId)
                                                 Dim objtm2 As New System.Timers.Timer
                                                 Dim oFlash2 As New clsFlash(lst2, m_BgColor, m_FlashColor)
                                                 objtm2.Enabled = True
@@ -305,7 +301,7 @@ PassCheckCat:
                             ' background colour.
                             If ShowNewsV = True Then
                                 lst = oListView.ListViewDataIn(NewsCat, Me.ListView_news, NewsTypeSortToInt,
-                                    PrefixV + ";" + split1(0) + ";" + SuffixV, News_suffixV, oPage, SymbolV & ";" & NewsSourceClr & ";" & TrackingNum & ";" & NewsId & ";" & SubId)
+                                    PrefixV + ";" + ArrDateTime(0) + ";" + SuffixV, SubItemV, oPage, SymbolV & ";" & NewsSourceName & ";" & TrackingNum & ";" & NewsId & ";" & SubId)
 
                             End If
                             Dim sectNews As String = SectorV
@@ -320,7 +316,7 @@ PassCheckCat:
                                             If InStr(";" & NewsCat & ";", ";" & oNewTab.ID & ";", CompareMethod.Text) Then
                                                 If oNewTab.Create Then
                                                     lst = oListView.ListViewDataIn(NewsCat, oNewTab.ListView, NewsTypeSortToInt,
-                                                        PrefixV + ";" + split1(0) + ";" + SuffixV, News_suffixV, oPage, SymbolV & ";" & NewsSourceClr & ";" & TrackingNum & ";" & NewsId & ";" & SubId)
+                                                        PrefixV + ";" + ArrDateTime(0) + ";" + SuffixV, SubItemV, oPage, SymbolV & ";" & NewsSourceName & ";" & TrackingNum & ";" & NewsId & ";" & SubId)
                                                     Try
                                                         oNewTab.NewsNumber += 1
                                                         oNewTab.TabPage.Text = oNewTab.TabText + "(" + oNewTab.NewsNumber.ToString("#,##0") + ")"
@@ -332,7 +328,7 @@ PassCheckCat:
                                         ElseIf dictIndustry.ContainsKey(myKey) Then
                                             If sectNews <> "" AndAlso dictIndustry(myKey).Contains(sectNews) Then
                                                 lst = oListView.ListViewDataIn(NewsCat, oNewTab.ListView, NewsTypeSortToInt,
-                                                     PrefixV + ";" + split1(0) + ";" + SuffixV, News_suffixV, oPage, SymbolV & ";" & NewsSourceClr & ";" & TrackingNum & ";" & NewsId & ";" & SubId)
+                                                     PrefixV + ";" + ArrDateTime(0) + ";" + SuffixV, SubItemV, oPage, SymbolV & ";" & NewsSourceName & ";" & TrackingNum & ";" & NewsId & ";" & SubId)
                                                 Try
                                                     oNewTab.NewsNumber += 1
                                                     oNewTab.TabPage.Text = oNewTab.TabText + "(" + oNewTab.NewsNumber.ToString("#,##0") + ")"
@@ -408,15 +404,14 @@ PassCheckCat:
 
                             If hasChanged = False Then
                                 If dictNewsTypeColor.Count > 0 Then
-                                    Dim catSrc As String = NewsCat
-                                    If catSrc <> "" Then
+                                    If NewsCat <> "" Then
                                         Try
                                             For Each keyID As String In dictNewsTypeColor.Keys
                                                 ' The first key found as a substring wins, in the
                                                 ' dictionary's enumeration order. A value that
                                                 ' ColorTranslator.FromHtml cannot parse throws, and
                                                 ' the Catch leaves the default colour.
-                                                If InStr(catSrc, keyID, CompareMethod.Text) > 0 Then
+                                                If InStr(NewsCat, keyID, CompareMethod.Text) > 0 Then
                                                     Dim theColor As Color = ColorTranslator.FromHtml(dictNewsTypeColor(keyID))
                                                     If ShowNewsV Then oListView.ListViewMakeForeColor(Me.ListView_news, 0, theColor)
                                                     If Not ListOfNewTab Is Nothing AndAlso ListOfNewTab.Count > 0 Then
