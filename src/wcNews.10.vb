@@ -184,27 +184,27 @@ Partial Public Class wcNews
                             If oRSS.DetailRSS.ContainsKey(oSubTreeNode.Tag) Then
                                 Dim oNodeLirt As XmlNodeList = oRSS.DetailRSS.Item(oSubTreeNode.Tag)
                                 If oNodeLirt IsNot Nothing Then
-                                    For iForTil As Integer = 0 To oNodeLirt.Count - 1
+                                    For iItem As Integer = 0 To oNodeLirt.Count - 1
                                         Try
-                                            Dim oNode As XmlNode = oNodeLirt.Item(iForTil).SelectSingleNode("title")
+                                            Dim oNode As XmlNode = oNodeLirt.Item(iItem).SelectSingleNode("title")
                                             If oNode IsNot Nothing Then
                                                 Title = oNode.InnerText
                                             Else
                                                 Title = ""
                                             End If
-                                            oNode = oNodeLirt.Item(iForTil).SelectSingleNode("pubDate")
+                                            oNode = oNodeLirt.Item(iItem).SelectSingleNode("pubDate")
                                             If oNode IsNot Nothing Then
                                                 pubDate = oNode.InnerText
                                             Else
                                                 pubDate = ""
                                             End If
                                             If Title = "" AndAlso pubDate = "" Then
-                                                If oNodeLirt.Item(iForTil).HasChildNodes Then
-                                                    For iForSubRSS As Integer = 0 To oNodeLirt.Item(iForTil).ChildNodes.Count - 1
-                                                        If oNodeLirt.Item(iForTil).ChildNodes.Item(iForSubRSS).LocalName = "title" Then
-                                                            Title = oNodeLirt.Item(iForTil).ChildNodes.Item(iForSubRSS).InnerText
-                                                        ElseIf oNodeLirt.Item(iForTil).ChildNodes.Item(iForSubRSS).LocalName = "updated" Then
-                                                            pubDate = oNodeLirt.Item(iForTil).ChildNodes.Item(iForSubRSS).InnerText
+                                                If oNodeLirt.Item(iItem).HasChildNodes Then
+                                                    For iChild As Integer = 0 To oNodeLirt.Item(iItem).ChildNodes.Count - 1
+                                                        If oNodeLirt.Item(iItem).ChildNodes.Item(iChild).LocalName = "title" Then
+                                                            Title = oNodeLirt.Item(iItem).ChildNodes.Item(iChild).InnerText
+                                                        ElseIf oNodeLirt.Item(iItem).ChildNodes.Item(iChild).LocalName = "updated" Then
+                                                            pubDate = oNodeLirt.Item(iItem).ChildNodes.Item(iChild).InnerText
                                                         End If
                                                     Next
                                                 End If
@@ -280,8 +280,7 @@ Partial Public Class wcNews
     Private Sub AddItemRssFeedToListView(ByVal pubDate As String, ByVal Title As String, ByVal link As String)
         Try
             If Me.InvokeRequired Then
-                Dim oAddItemHandler As New AddItemRssFeedToListViewHandler(AddressOf AddItemRssFeedToListViewProcess)
-                Me.Invoke(oAddItemHandler, New Object() {pubDate, Title, link})
+                Me.Invoke(New AddItemRssFeedToListViewHandler(AddressOf AddItemRssFeedToListViewProcess), New Object() {pubDate, Title, link})
             Else
                 AddItemRssFeedToListViewProcess(pubDate, Title, link)
             End If
@@ -305,13 +304,13 @@ Partial Public Class wcNews
     Private Sub ContextMenuStrip1_ItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles ContextMenuStrip1.ItemClicked
         Try
             Select Case e.ClickedItem.Name.ToUpper
-                Case "UPDATERSS".ToUpper
+                Case "UPDATERSS"
                     If ContextMenuStrip1.Tag IsNot Nothing AndAlso ContextMenuStrip1.Tag.GetType Is GetType(TreeNode) Then
                         Dim oTreeNode As TreeNode = ContextMenuStrip1.Tag
                         oRSS.UpdateRSS(oTreeNode)
                         Exit Sub
                     End If
-                Case "REMOVERSS".ToUpper
+                Case "REMOVERSS"
                     If ContextMenuStrip1.Tag IsNot Nothing AndAlso ContextMenuStrip1.Tag.GetType Is GetType(TreeNode) Then
                         Dim oTreeNode As TreeNode = ContextMenuStrip1.Tag
                         If MsgBox("Do you want to remove " & oTreeNode.Name & "?", vbQuestion + vbYesNo, "Confirm !") = MsgBoxResult.Yes Then
@@ -329,26 +328,25 @@ Partial Public Class wcNews
             DetectErrorMsg(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType.ToString & ", " & System.Reflection.MethodBase.GetCurrentMethod().ToString, ex, "")
         End Try
     End Sub
-    Private Sub ContextMenuStrip2_ItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles ContextMenuGroup.ItemClicked
+    Private Sub ContextMenuGroup_ItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles ContextMenuGroup.ItemClicked
         Try
-            Dim strMenu As String = e.ClickedItem.Name.ToUpper.Trim
-            Select Case strMenu
-                Case "UpdateAllRSS".ToUpper.Trim
+            Select Case e.ClickedItem.Name.ToUpper.Trim
+                Case "UPDATEALLRSS"
                     If ContextMenuGroup.Tag IsNot Nothing AndAlso ContextMenuGroup.Tag.GetType Is GetType(TreeNode) Then
                         Dim oTreeNode As TreeNode = ContextMenuGroup.Tag
-                        For Each rssRootTreeNode As TreeNode In oTreeNode.Nodes
-                            oRSS.UpdateRSS(rssRootTreeNode)
+                        For Each oRSSNode As TreeNode In oTreeNode.Nodes
+                            oRSS.UpdateRSS(oRSSNode)
                         Next
                         Exit Sub
                     End If
-                Case "RemoveRSSGroup".ToUpper.Trim
+                Case "REMOVERSSGROUP"
                     Dim oTreeNode As TreeNode = ContextMenuGroup.Tag
                     If MsgBox("Do you want to remove Group " & oTreeNode.Name & "?", vbQuestion + vbYesNo, "Confirm !") = MsgBoxResult.Yes Then
                         If TreeViewRSS.Nodes.ContainsKey(oTreeNode.Name) Then
-                            For Each rssRootTreeNode As TreeNode In oTreeNode.Nodes.Cast(Of TreeNode).ToList()
-                                TreeViewRSS.Nodes.Item(oTreeNode.Name).Nodes.RemoveByKey(rssRootTreeNode.Name)
-                                If oRSS.DetailRSS.ContainsKey(rssRootTreeNode.Tag) Then
-                                    oRSS.DetailRSS.Remove(rssRootTreeNode.Tag)
+                            For Each oRSSNode As TreeNode In oTreeNode.Nodes.Cast(Of TreeNode).ToList()
+                                TreeViewRSS.Nodes.Item(oTreeNode.Name).Nodes.RemoveByKey(oRSSNode.Name)
+                                If oRSS.DetailRSS.ContainsKey(oRSSNode.Tag) Then
+                                    oRSS.DetailRSS.Remove(oRSSNode.Tag)
                                 End If
                             Next
                             TreeViewRSS.Nodes.RemoveByKey(oTreeNode.Name)

@@ -383,8 +383,8 @@ Partial Public Class wcNews : Inherits System.Windows.Forms.UserControl
             lvBCSNews.Font = oFontNewsList
             lvTradeLineOrderLog.Font = oFontNewsList
             If ListOfNewTab IsNot Nothing AndAlso ListOfNewTab.Count > 0 Then
-                For Each Tabpages As clsNewTab In ListOfNewTab
-                    Tabpages.ListView.Font = oFontNewsList
+                For Each oNewTab As clsNewTab In ListOfNewTab
+                    oNewTab.ListView.Font = oFontNewsList
                 Next
             End If
             ' A new font changes row and text sizes, so the layout and column widths are
@@ -635,9 +635,9 @@ Partial Public Class wcNews : Inherits System.Windows.Forms.UserControl
                 oLvi.BackColor = m_BgColor
             Next
             If ListOfNewTab IsNot Nothing AndAlso ListOfNewTab.Count > 0 Then
-                For Each Tabpages As clsNewTab In ListOfNewTab
-                    Tabpages.ListView.BackColor = m_BgColor
-                    For Each oLvi As ListViewItem In Tabpages.ListView.Items
+                For Each oNewTab As clsNewTab In ListOfNewTab
+                    oNewTab.ListView.BackColor = m_BgColor
+                    For Each oLvi As ListViewItem In oNewTab.ListView.Items
                         oLvi.BackColor = m_BgColor
                     Next
                 Next
@@ -692,8 +692,8 @@ Partial Public Class wcNews : Inherits System.Windows.Forms.UserControl
             frmOptionsNews.TreeView_highlight_eng.ForeColor = m_FontColor
             frmOptionsNews.ListView_stock.ForeColor = m_FontColor
             If ListOfNewTab IsNot Nothing AndAlso ListOfNewTab.Count > 0 Then
-                For Each Tabpages As clsNewTab In ListOfNewTab
-                    Tabpages.ListView.ForeColor = m_FontColor
+                For Each oNewTab As clsNewTab In ListOfNewTab
+                    oNewTab.ListView.ForeColor = m_FontColor
                 Next
             End If
         Catch ex As Exception

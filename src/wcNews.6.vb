@@ -29,10 +29,7 @@ Partial Public Class wcNews
     Private bScriptErrorsSuppressed As Boolean = True
     Private m_CurrentDate As String = ""
     Public oListAccountId As New List(Of String)
-    ''' <summary>
-    ''' Stored as text: "30".
-    ''' </summary>
-    Public strShowRecord As String = CStr(30)
+    Public strShowRecord As String = "30"
     Private WithEvents bgWorker As New System.ComponentModel.BackgroundWorker
     Private LoadedBCS As Boolean = False
     Private m_FlashInterval As Integer = 1000
@@ -103,8 +100,8 @@ Partial Public Class wcNews
     Public strLimitData As Integer = 3
     Private oMsg As New TorneRel.Libraries.BroadcastMsg.Message
     Public dictNewsTypeColor As New Dictionary(Of String, String)
-    Private m_ClickNumber1 As Single = 0
-    Private m_ClickNumber2 As Single = 0
+    Private m_SymbolBoxClickCount As Single = 0
+    Private m_SearchBoxClickCount As Single = 0
     Public bResetFixbugSearch As Boolean = False
     Public CanUseRSS As Boolean = True
     Private WithEvents oRSS As clsRSS = Nothing
@@ -161,7 +158,6 @@ Partial Public Class wcNews
     ''' example, "10, 12,,15" gives "10", "12", "15".
     ''' </summary>
     Private Sub GetNewsFrIdxCategory()
-        Dim strTemp As String = ""
         Dim arrCatId() As String = Nothing
         Try
             ' Once the list exists it is never rebuilt, so later changes to

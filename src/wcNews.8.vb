@@ -15,19 +15,19 @@ Partial Public Class wcNews
             Const Category As String = "6900"
             Const Country As String = "7300"
 
-            Dim strColorMethod As String
+            Dim strNewsType As String
 
             Dim iIconIdx As Integer = -1
-            Dim _arr As String()
-            Dim _arr1 As String()
-            Dim tmp_arr As String()
+            Dim arrRecords As String()
+            Dim arrFields As String()
+            Dim arrReply As String()
             Dim strSubItem As String = ""
             Dim strTmpDate As String
             Dim strSourceName As String = ""
-            Dim strEncryptCode As String = ""
-            Dim strCountryCode As String
+            Dim strSymbolText As String = ""
+            Dim strSymbol As String
             Dim objColor As Color
-            Dim bFilterAuto As Boolean
+            Dim bHighlighted As Boolean
 
 
             ListView_news.Items.Clear()
@@ -39,8 +39,8 @@ Partial Public Class wcNews
 
                 ' Part 0 holds the records, part 1 the total page count; input without "|" throws
                 ' here and is handled by the outer Catch.
-                tmp_arr = Split(strTmp, "|", -1, CompareMethod.Text)
-                TotalPage = tmp_arr(1)
+                arrReply = Split(strTmp, "|", -1, CompareMethod.Text)
+                TotalPage = arrReply(1)
                 ' For example, page 2 of 5 shows "Page : 2/5"; the same text and the current query
                 ' settings are stored per tab so switching tabs can restore them.
                 Me.GroupBox_option.Text = "Page : " & CurrentPage & "/" & TotalPage
@@ -63,24 +63,24 @@ Partial Public Class wcNews
                 End If
 
 
-                If Trim(tmp_arr(0)) <> "" Then
+                If Trim(arrReply(0)) <> "" Then
 
-                    _arr = Split(tmp_arr(0), ",,", -1, CompareMethod.Text)
+                    arrRecords = Split(arrReply(0), ",,", -1, CompareMethod.Text)
                     Dim strTicker As String = ""
                     Dim strSign As String = ""
                     Dim strCode As String = ""
 
-                    For int_i = 0 To UBound(_arr)
+                    For int_i = 0 To UBound(arrRecords)
 
-                        If Trim(_arr(int_i)) <> "" Then
-                            _arr1 = Split(_arr(int_i), "#", -1, CompareMethod.Text)
+                        If Trim(arrRecords(int_i)) <> "" Then
+                            arrFields = Split(arrRecords(int_i), "#", -1, CompareMethod.Text)
                             Try
 
-                                If Trim(_arr1(2)) <> "" Then
-                                    Dim Arr2() As String = Split(_arr1(2), " ")
+                                If Trim(arrFields(2)) <> "" Then
+                                    Dim arrDateTime() As String = Split(arrFields(2), " ")
                                     Try
-                                        Dim dateUs As DateTime = Arr2(0)
-                                        Dim strDateFormat As String = dateUs.ToString("yyyy-MM-dd")
+                                        Dim dateNews As DateTime = arrDateTime(0)
+                                        Dim strDateNews As String = dateNews.ToString("yyyy-MM-dd")
 
                                         Dim oDate As DateTime = CurrentDate
                                         Dim strDateCur As String = oDate.ToString("yyyy-MM-dd")
@@ -88,20 +88,20 @@ Partial Public Class wcNews
                                         ' Headlines dated before CurrentDate show "dd/MM/yy time";
                                         ' same-day headlines show only the time, e.g. a one-day
                                         ' gap gives DateDiff = 1 and the long form.
-                                        If DateDiff(DateInterval.Day, CDate(strDateFormat), CDate(strDateCur)) > 0 Then
-                                            strTmpDate = CType(Arr2(0), DateTime).ToString("dd/MM/yy") & " " & Arr2(1)
+                                        If DateDiff(DateInterval.Day, CDate(strDateNews), CDate(strDateCur)) > 0 Then
+                                            strTmpDate = dateNews.ToString("dd/MM/yy") & " " & arrDateTime(1)
                                         Else
-                                            strTmpDate = Arr2(1)
+                                            strTmpDate = arrDateTime(1)
                                         End If
                                     Catch ex As Exception
-                                        strTmpDate = Arr2(1)
+                                        strTmpDate = arrDateTime(1)
                                     End Try
 
                                     iIconIdx = -1
                                     ' Field 10 is optional; records with 10 or fewer fields keep
                                     ' icon -1 unless a type code below matches.
-                                    If UBound(_arr1) > 9 Then
-                                        Select Case Val(_arr1(10))
+                                    If UBound(arrFields) > 9 Then
+                                        Select Case Val(arrFields(10))
                                             Case 1
                                                 iIconIdx = 0 'เว็บไซต์ต่าง ประเทศ	
                                             Case 2
@@ -121,50 +121,50 @@ Partial Public Class wcNews
                                     ' These codes are matched as substrings of field 5 and
                                     ' override the source icon chosen above; the first match in
                                     ' the order Stock, Sector, Category, Country wins.
-                                    If InStr(_arr1(5), Stock, CompareMethod.Text) > 0 Then 'Stock
+                                    If InStr(arrFields(5), Stock, CompareMethod.Text) > 0 Then 'Stock
                                         iIconIdx = 3
-                                    ElseIf InStr(_arr1(5), Sector, CompareMethod.Text) > 0 Then 'Sector    
+                                    ElseIf InStr(arrFields(5), Sector, CompareMethod.Text) > 0 Then 'Sector    
                                         iIconIdx = 4
-                                    ElseIf InStr(_arr1(5), Category, CompareMethod.Text) > 0 Then 'Category
+                                    ElseIf InStr(arrFields(5), Category, CompareMethod.Text) > 0 Then 'Category
                                         iIconIdx = 6
-                                    ElseIf InStr(_arr1(5), Country, CompareMethod.Text) > 0 Then 'Country							
+                                    ElseIf InStr(arrFields(5), Country, CompareMethod.Text) > 0 Then 'Country							
                                         iIconIdx = 8
                                     End If
 
 
-                                    strCountryCode = ""
-                                    If _arr1(4) <> "" Then
-                                        strSourceName = oSource.CheckSource(_arr1(4))
+                                    strSymbol = ""
+                                    If arrFields(4) <> "" Then
+                                        strSourceName = oSource.CheckSource(arrFields(4))
                                     End If
 
-                                    If _arr1(0) <> "" Then
+                                    If arrFields(0) <> "" Then
 
-                                        strCountryCode = oEncryptDecrypt.Decode(_arr1(0))
+                                        strSymbol = oEncryptDecrypt.Decode(arrFields(0))
 
-                                        strEncryptCode = "[ " & oEncryptDecrypt.Decode(_arr1(0)) & " ]"
+                                        strSymbolText = "[ " & oEncryptDecrypt.Decode(arrFields(0)) & " ]"
 
                                     Else
-                                        strEncryptCode = "[ - ]"
+                                        strSymbolText = "[ - ]"
                                     End If
 
-                                    strSubItem = strTmpDate & "  " & strSourceName & "  " & strEncryptCode & "  " & _arr1(1)
+                                    strSubItem = strTmpDate & "  " & strSourceName & "  " & strSymbolText & "  " & arrFields(1)
                                     strSign = ""
                                     strTicker = ""
                                     strCode = ""
                                     ' Fields 12 to 14 are optional and default to empty when the
                                     ' record is shorter.
-                                    If _arr1.Length >= 13 Then
-                                        strSign = _arr1(12).Trim
+                                    If arrFields.Length >= 13 Then
+                                        strSign = arrFields(12).Trim
                                     End If
-                                    If _arr1.Length >= 14 Then
-                                        strTicker = _arr1(13).Trim
+                                    If arrFields.Length >= 14 Then
+                                        strTicker = arrFields(13).Trim
                                     End If
-                                    If _arr1.Length >= 15 Then
-                                        strCode = _arr1(14).Trim
+                                    If arrFields.Length >= 15 Then
+                                        strCode = arrFields(14).Trim
                                     End If
                                     ' Each record's row is built before it is coloured, and the
                                     ' colour calls address it as the last row of the list.
-                                    oListView.ListViewMakeRow(_arr1(5), ListView_news, iIconIdx, _arr1(3) & ";" & Arr2(0) & ";" & _arr1(7), strCountryCode & ";" & strSourceName & ";" & strSign & ";" & strTicker & ";" & strCode, strSubItem)
+                                    oListView.ListViewMakeRow(arrFields(5), ListView_news, iIconIdx, arrFields(3) & ";" & arrDateTime(0) & ";" & arrFields(7), strSymbol & ";" & strSourceName & ";" & strSign & ";" & strTicker & ";" & strCode, strSubItem)
 
                                     ' Colour precedence: stock-tagged rows always get the hot-news
                                     ' colour; otherwise a sector highlight, then a stock highlight
@@ -174,38 +174,38 @@ Partial Public Class wcNews
                                         oListView.ListViewMakeForeColor(ListView_news, ListView_news.Items.Count - 1, m_HotNewsColor)
 
                                     Else
-                                        bFilterAuto = False
-                                        If _arr1(6) <> "" Then
+                                        bHighlighted = False
+                                        If arrFields(6) <> "" Then
                                             ' Sector and stock highlights only apply while the
                                             ' highlight checkbox is ticked; unticking it leaves
                                             ' only the news-type colour.
                                             If ModuleNews.frmOptionsNews.CheckBox_highlight.Checked Then
-                                                If HashSector.Contains(_arr1(6)) Then
-                                                    oListView.ListViewMakeForeColor(ListView_news, ListView_news.Items.Count - 1, HashSector(_arr1(6)))
-                                                    bFilterAuto = True
+                                                If HashSector.Contains(arrFields(6)) Then
+                                                    oListView.ListViewMakeForeColor(ListView_news, ListView_news.Items.Count - 1, HashSector(arrFields(6)))
+                                                    bHighlighted = True
                                                 End If
                                             End If
                                         End If
-                                        If oEncryptDecrypt.Decode(_arr1(0)) <> "" Then
+                                        If oEncryptDecrypt.Decode(arrFields(0)) <> "" Then
                                             If ModuleNews.frmOptionsNews.CheckBox_highlight.Checked Then
-                                                If HashStock.Contains(oEncryptDecrypt.Decode(_arr1(0))) Then
-                                                    oListView.ListViewMakeForeColor(ListView_news, ListView_news.Items.Count - 1, HashStock(oEncryptDecrypt.Decode(_arr1(0))))
-                                                    bFilterAuto = True
+                                                If HashStock.Contains(oEncryptDecrypt.Decode(arrFields(0))) Then
+                                                    oListView.ListViewMakeForeColor(ListView_news, ListView_news.Items.Count - 1, HashStock(oEncryptDecrypt.Decode(arrFields(0))))
+                                                    bHighlighted = True
                                                 End If
                                             End If
                                         End If
 
-                                        If Not bFilterAuto Then
+                                        If Not bHighlighted Then
                                             If dictNewsTypeColor IsNot Nothing AndAlso dictNewsTypeColor.Count > 0 Then
 
-                                                strColorMethod = _arr1(5)
-                                                If strColorMethod <> "" Then
+                                                strNewsType = arrFields(5)
+                                                If strNewsType <> "" Then
                                                     Try
                                                         ' The first key found as a substring of field 5
                                                         ' decides the colour, so with overlapping keys the
                                                         ' dictionary's enumeration order matters.
                                                         For Each key As String In dictNewsTypeColor.Keys
-                                                            If InStr(strColorMethod, key, CompareMethod.Text) > 0 Then
+                                                            If InStr(strNewsType, key, CompareMethod.Text) > 0 Then
                                                                 objColor = ColorTranslator.FromHtml(dictNewsTypeColor.Item(key))
                                                                 oListView.ListViewMakeForeColor(ListView_news, ListView_news.Items.Count - 1, objColor)
                                                                 Exit For
@@ -302,17 +302,10 @@ Partial Public Class wcNews
             bIsReset = True
             frmOptionsNews.RefNews = Me
 
-            Dim strPrevTypeDate As String
-            Dim strPrevNum As String
-            Dim strPrevTimeFrame As String
-            Dim tmpWhereDate As String
 
             Const INT_PREVNUM_DEFAULT As Integer = 3
             Dim strCurrentDate As String
-            Dim strKeyFormat As String
 
-            strPrevTimeFrame = ""
-            strPrevTypeDate = ""
             Source = oSource.ClearArr()
             Sector = oSector.ClearArr()
             Category = oCategory.ClearArr()
@@ -327,12 +320,9 @@ Partial Public Class wcNews
             ' A selected non-first tab that is the active page gets a relative window (type "M",
             ' number 3); any other tab gets the current date only.
             If (PageActive IsNot Nothing) AndAlso TabControl1.SelectedTab Is PageActive.TabPage AndAlso TabControl1.SelectedIndex <> 0 Then
-                strPrevTypeDate = "M"
-                tmpWhereDate = 1
-                strPrevNum = INT_PREVNUM_DEFAULT
-                WhereDate = tmpWhereDate
-                PrevTypeDate = strPrevTypeDate
-                PrevNum = strPrevNum
+                WhereDate = TypeDate.Previous
+                PrevTypeDate = "M"
+                PrevNum = INT_PREVNUM_DEFAULT
                 oTopicNews.obj.intWheredate = WhereDate
                 oTopicNews.obj.strPrevnum = PrevNum
                 oTopicNews.obj.strPrevtype = PrevTypeDate
@@ -350,7 +340,6 @@ Partial Public Class wcNews
                 frmOptionsNews.DateTimePicker_start.Value = CurrentDate
                 frmOptionsNews.DateTimePicker_end.Value = CurrentDate
             Else
-                strKeyFormat = "yyyy-MM-dd HH:mm:ss"
                 strCurrentDate = CurrentDate
                 Dim Current As DateTime
                 Dim format As String = ""
@@ -516,40 +505,38 @@ Partial Public Class wcNews
                 ' With no selection SelectedItems(0) throws and the error is reported by the
                 ' Catch; rows with empty text raise no event.
                 If TmpListView.SelectedItems(0).Text <> "" Then
-                    Dim tmppopup As Boolean = True
-                    Dim strID As String = ""
-                    Dim strFirstSpace As String = ""
-                    Dim strline As String = ""
-                    Dim strPositionSymbol As String = ""
-                    Dim strNameSymbol As String = ""
-                    Dim strCountryCode As String = ""
+                    Dim bPopup As Boolean = True
+                    Dim strSymbol As String = ""
+                    Dim strNewsType As String = ""
+                    Dim strSign As String = ""
+                    Dim strTicker As String = ""
+                    Dim strCode As String = ""
 
-                    strID = TmpListView.SelectedItems(0).SubItems(1).Text
-                    strline = TmpListView.SelectedItems(0).SubItems(2).Text
+                    strNewsType = TmpListView.SelectedItems(0).SubItems(2).Text
 
-                    If strline <> "" Then
+                    If strNewsType <> "" Then
                         ' A line containing the not-read marker in brackets is opened without a
                         ' popup.
-                        If InStr(strline, "(" & strFixNotReadNews & ")", CompareMethod.Text) > 0 Then
-                            tmppopup = False
+                        If InStr(strNewsType, "(" & strFixNotReadNews & ")", CompareMethod.Text) > 0 Then
+                            bPopup = False
                         End If
                     End If
 
                     ' The Tag is split on ";"; element 1 is read unconditionally below, so at
                     ' least two parts are required, while elements 2 to 4 are optional.
-                    Dim arline() As String = Split(TmpListView.SelectedItems(0).Tag.ToString, ";", -1, CompareMethod.Text)
-                    strFirstSpace = arline(0)
-                    If arline.Length >= 3 Then
-                        strPositionSymbol = arline(2)
+                    Dim arrTag() As String = Split(TmpListView.SelectedItems(0).Tag.ToString, ";", -1, CompareMethod.Text)
+                    strSymbol = arrTag(0)
+                    If arrTag.Length >= 3 Then
+                        strSign = arrTag(2)
                     End If
-                    If arline.Length >= 4 Then
-                        strNameSymbol = arline(3)
+                    If arrTag.Length >= 4 Then
+                        strTicker = arrTag(3)
                     End If
-                    If arline.Length >= 5 Then
-                        strCountryCode = arline(4)
+                    If arrTag.Length >= 5 Then
+                        strCode = arrTag(4)
                     End If
 
-                    RaiseEvent ItemDoubleClick(TmpListView.SelectedItems(0).Text, TmpListView.SelectedItems(0).Tag.ToString.Split(";"c)(1), tmppopup, strFirstSpace, strPositionSymbol, strNameSymbol, strCountryCode)
+                    RaiseEvent ItemDoubleClick(TmpListView.SelectedItems(0).Text, TmpListView.SelectedItems(0).Tag.ToString.Split(";"c)(1), bPopup, strSymbol, strSign, strTicker, strCode)
 
                 End If
 
@@ -580,12 +567,12 @@ Partial Public Class wcNews
     Private Sub Box_searchsymbol_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Box_searchsymbol.Click
         Try
             RaiseEvent Activeted()
-            If m_ClickNumber1 Mod 2 = 0 Then
+            If m_SymbolBoxClickCount Mod 2 = 0 Then
                 Box_searchsymbol.SelectionStart = 0
                 Box_searchsymbol.SelectionLength = Len(Box_searchsymbol.Text)
             End If
             Box_searchsymbol.Focus()
-            m_ClickNumber1 += 1
+            m_SymbolBoxClickCount += 1
         Catch ex As Exception
             DetectErrorMsg(System.Reflection.MethodBase.GetCurrentMethod.DeclaringType.ToString & ", " & System.Reflection.MethodBase.GetCurrentMethod.ToString, ex, "")
         End Try

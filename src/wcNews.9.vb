@@ -18,14 +18,14 @@ Partial Public Class wcNews
             TextBox_search.Focus()
             ' The counter starts at 0, so the first, third and later odd-numbered clicks select
             ' all the text. The clicks in between leave the caret where it was clicked.
-            If m_ClickNumber2 Mod 2 = 0 Then
+            If m_SearchBoxClickCount Mod 2 = 0 Then
                 TextBox_search.SelectionStart = 0
                 TextBox_search.SelectionLength = Len(TextBox_search.Text)
 
             End If
 
             TextBox_search.Focus()
-            m_ClickNumber2 += 1
+            m_SearchBoxClickCount += 1
 
         Catch ex As Exception
             DetectErrorMsg(Reflection.MethodInfo.GetCurrentMethod.DeclaringType.ToString & ", " & Reflection.MethodInfo.GetCurrentMethod.ToString, ex, "")
@@ -87,9 +87,6 @@ Partial Public Class wcNews
                 bGetFromLastRowOfPage = False
                 Return True
             End If
-            If focusIndex >= 1 Then
-                focusIndex = focusIndex - 1
-            End If
         Catch ex As Exception
 
         End Try
@@ -114,28 +111,27 @@ Partial Public Class wcNews
             If Asc(e.KeyChar) = 13 Then
                 Dim ListV As ListView = CType(sender, ListView)
                 If (Not ListV.SelectedItems Is Nothing) AndAlso ListV.SelectedItems.Count > 0 AndAlso ListV.SelectedItems(0).Text <> "" Then
-                    Dim StrHeadtext As String = ListV.SelectedItems(0).SubItems(1).Text
-                    Dim Active As Boolean = True
+                    Dim bPopup As Boolean = True
 
-                    Dim StrReadnews As String = ListV.SelectedItems(0).SubItems(2).Text
+                    Dim strNewsType As String = ListV.SelectedItems(0).SubItems(2).Text
                     ' A row whose read column contains the not-read marker in brackets is raised
-                    ' with Active set to False.
-                    If StrReadnews <> "" AndAlso InStr(StrReadnews, "(" & strFixNotReadNews & ")", CompareMethod.Text) > 0 Then Active = False
-                    Dim StrFilterTimeDate As String = "", StrFilterTopic As String = "", StrFilterTicker As String = ""
+                    ' with bPopup set to False.
+                    If strNewsType <> "" AndAlso InStr(strNewsType, "(" & strFixNotReadNews & ")", CompareMethod.Text) > 0 Then bPopup = False
+                    Dim strSign As String = "", strTicker As String = "", strCode As String = ""
 
                     ' The tag holds ";"-separated fields. Field 0 is the first path, field 1 goes
                     ' to the handler, and fields 2 to 4 (time/date, topic, ticker) are optional. A
                     ' tag with fewer than two fields throws at the raise below, and the catch
                     ' reports it.
-                    Dim strArrFilter() As String = Split(ListV.SelectedItems(0).Tag.ToString, ";", -1, CompareMethod.Text)
-                    Dim StrFirstpath As String = strArrFilter(0)
+                    Dim arrTag() As String = Split(ListV.SelectedItems(0).Tag.ToString, ";", -1, CompareMethod.Text)
+                    Dim strSymbol As String = arrTag(0)
 
-                    If strArrFilter.Length >= 3 Then
-                        StrFilterTimeDate = strArrFilter(2)
+                    If arrTag.Length >= 3 Then
+                        strSign = arrTag(2)
                     End If
-                    If strArrFilter.Length >= 4 Then StrFilterTopic = strArrFilter(3)
-                    If strArrFilter.Length >= 5 Then StrFilterTicker = strArrFilter(4)
-                    RaiseEvent ItemDoubleClick(ListV.SelectedItems(0).Text, ListV.SelectedItems(0).Tag.ToString.Split(";")(1), Active, StrFirstpath, StrFilterTimeDate, StrFilterTopic, StrFilterTicker)
+                    If arrTag.Length >= 4 Then strTicker = arrTag(3)
+                    If arrTag.Length >= 5 Then strCode = arrTag(4)
+                    RaiseEvent ItemDoubleClick(ListV.SelectedItems(0).Text, ListV.SelectedItems(0).Tag.ToString.Split(";")(1), bPopup, strSymbol, strSign, strTicker, strCode)
                 End If
             End If
             ' An ASCII digit or letter typed in the list starts a symbol search, with that
@@ -143,8 +139,7 @@ Partial Public Class wcNews
             If (Asc(e.KeyChar) >= 48 AndAlso Asc(e.KeyChar) <= 57) OrElse (Asc(e.KeyChar) >= 65 AndAlso Asc(e.KeyChar) <= 90) OrElse (Asc(e.KeyChar) >= 97 AndAlso Asc(e.KeyChar) <= 122) Then
                 Box_searchsymbol.Visible = True
                 Box_searchsymbol.Focus()
-                Dim strText As String = e.KeyChar
-                Box_searchsymbol.Text = strText.ToUpper
+                Box_searchsymbol.Text = e.KeyChar.ToString.ToUpper
                 ' The caret goes after the seeded character so the next keystroke appends to it
                 ' instead of replacing it.
                 Box_searchsymbol.SelectionStart = 1
@@ -227,7 +222,7 @@ Partial Public Class wcNews
                 tmRetryLoadStockInsight = New System.Windows.Forms.Timer
                 tmRetryLoadStockInsight.Stop()
                 tmRetryLoadStockInsight.Interval = 1000
-                AddHandler tmRetryLoadStockInsight.Tick, AddressOf tmLoadNewsInsight_Tick
+                AddHandler tmRetryLoadStockInsight.Tick, AddressOf tmRetryLoadStockInsight_Tick
             End If
 
             ' The load runs one second later. Calling Start on a timer that is already running
@@ -238,11 +233,10 @@ Partial Public Class wcNews
         End Try
     End Sub
 
-    Private Sub tmLoadNewsInsight_Tick(sender As Object, e As EventArgs)
+    Private Sub tmRetryLoadStockInsight_Tick(sender As Object, e As EventArgs)
         Try
             ' Stopping in the handler makes each Start give exactly one load.
             CType(sender, System.Windows.Forms.Timer).Stop()
-            sender = Nothing
             LoadNewsInsightWithWebBrowser()
 
         Catch ex As Exception
@@ -251,7 +245,7 @@ Partial Public Class wcNews
     End Sub
 
     Private Sub LoadNewsInsightWithWebBrowser()
-        Dim StrSearchStock As String = "", StrUrlPage As String = "", strKeyword As String = "", strLimited As String = ""
+        Dim StrSearchStock As String = "", StrUrlPage As String = "", strKeyword As String = ""
 
         Try
             StrSearchStock = oTopicNews.obj.strFiltersymbol
@@ -259,7 +253,6 @@ Partial Public Class wcNews
             WebBrowser1.ScriptErrorsSuppressed = ScriptErrorsSuppressed
 
             StrSearchStock = StrSearchStock.ToUpper
-            strLimited = StockInsightLimit
 
 
             StrSearchStock = StrSearchStock.Trim
@@ -267,7 +260,7 @@ Partial Public Class wcNews
             ' keyword, which are then escaped in the URL.
             StrSearchStock = StrSearchStock.Replace("&", "'and'")
             strKeyword = strKeyword.Replace("&", "'and'")
-            StrUrlPage = MainWebUrl & Me.strStockInsightPath & "?symbol=" & Uri.EscapeDataString(StrSearchStock) & "&title=" & Uri.EscapeDataString(strKeyword) & "&limited=" & strLimited & "&user_id=" & UserId
+            StrUrlPage = MainWebUrl & Me.strStockInsightPath & "?symbol=" & Uri.EscapeDataString(StrSearchStock) & "&title=" & Uri.EscapeDataString(strKeyword) & "&limited=" & StockInsightLimit & "&user_id=" & UserId
 
             ' Any page still loading is cancelled before the new navigation.
             WebBrowser1.Stop()
