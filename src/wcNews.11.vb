@@ -123,7 +123,6 @@ Partial Public Class wcNews
             For Each strTab As String In arrData
                 If strTab <> "" Then
                     Dim temp As String()
-                    Dim strName As String
                     Dim strCode As String
                     Dim strDesc As String
 
@@ -133,7 +132,6 @@ Partial Public Class wcNews
 
                     strDesc = temp(1).Trim
                     strCode = temp(0)
-                    strName = ""
                     Dim NewTab As New TabPage
                     Dim oNewTagData As New clsNewTab
                     NewTab.ToolTipText = strDesc
@@ -230,13 +228,13 @@ Partial Public Class wcNews
             ' whichever tab held it before.
             Tab.Controls.Add(PanelTop)
 
-            Dim bTabCreate As Boolean = False
+            Dim bIsNewTab As Boolean = False
 
             If ListOfNewTab IsNot Nothing AndAlso ListOfNewTab.Count > 0 Then
                 For Each oNewTab As clsNewTab In ListOfNewTab
                     If Tab Is oNewTab.TabPage Then
-                        bTabCreate = True
-                        bNewTabActive = bTabCreate
+                        bIsNewTab = True
+                        bNewTabActive = bIsNewTab
                         PageActive = oNewTab
                         Button_language.Enabled = False
                         If oNewTab.Create = False Then
@@ -257,8 +255,8 @@ Partial Public Class wcNews
             End If
             ' Reset after the loop, so it is True only when the selected tab is one of the topic
             ' tabs.
-            bNewTabActive = bTabCreate
-            If bTabCreate = False Then
+            bNewTabActive = bIsNewTab
+            If bIsNewTab = False Then
 
                 ' Only the main list at index 0 is refreshed here, and only it enables the
                 ' language button.
@@ -281,11 +279,11 @@ Partial Public Class wcNews
 
     Private Sub ResetTabNews()
         Try
-            Dim strPrevDate, strPrevNum, strPrevDateType, strEndDate As String
+            Dim strEndDate, strPrevNum, strPrevDateType, strStartDate As String
             Dim strWhereDate As String
             Dim eMultimediaType As Multimedia
 
-            strWhereDate = 1
+            strWhereDate = TypeDate.Previous
             strPrevDateType = "M"
             strPrevNum = 3
 
@@ -293,22 +291,19 @@ Partial Public Class wcNews
             ' then defaults with today's date.
             If dictPageInfo.ContainsKey(TabControl1.SelectedTab) = False Then
                 If dictTempTabPages.ContainsKey(TabControl1.SelectedTab.Name) = False Then
-                    strWhereDate = 1
+                    strWhereDate = TypeDate.Previous
                     strPrevDateType = "M"
                     strPrevNum = 3
-                    strPrevDate = Now.ToString("yyyy-MM-dd")
                     strEndDate = Now.ToString("yyyy-MM-dd")
+                    strStartDate = Now.ToString("yyyy-MM-dd")
                     eMultimediaType = Multimedia.with_multimedia
                 Else
                     Dim oTabData As clsTabPageData = dictTempTabPages(TabControl1.SelectedTab.Name)
                     strWhereDate = oTabData.WhereDate
                     strPrevDateType = oTabData.PrevDateType
                     strPrevNum = oTabData.Prevnum
-                    ' The local names are crossed here and crossed back when assigned to StartDate
-                    ' and EndDate below, so the stored start and end dates reach oTopicNews
-                    ' unchanged.
-                    strPrevDate = oTabData.EndDate
-                    strEndDate = oTabData.StartDate
+                    strEndDate = oTabData.EndDate
+                    strStartDate = oTabData.StartDate
                     eMultimediaType = oTabData.MultimediaType
                 End If
 
@@ -317,8 +312,8 @@ Partial Public Class wcNews
                 strWhereDate = oTabData.WhereDate
                 strPrevDateType = oTabData.PrevDateType
                 strPrevNum = oTabData.Prevnum
-                strPrevDate = oTabData.EndDate
-                strEndDate = oTabData.StartDate
+                strEndDate = oTabData.EndDate
+                strStartDate = oTabData.StartDate
                 eMultimediaType = oTabData.MultimediaType
             End If
 
@@ -327,8 +322,8 @@ Partial Public Class wcNews
             WhereDate = strWhereDate
             PrevNum = strPrevNum
             PrevTypeDate = strPrevDateType
-            StartDate = strEndDate
-            EndDate = strPrevDate
+            StartDate = strStartDate
+            EndDate = strEndDate
             MultimediaType = eMultimediaType
             oTopicNews.obj.intWheredate = WhereDate
             oTopicNews.obj.strPrevnum = PrevNum
@@ -419,14 +414,12 @@ Partial Public Class wcNews
     Private Function CheckDateTime() As Boolean
         CheckDateTime = False
         Try
-            Dim strTextDatetime As String
             ' Ensures an entry exists for the selected tab before the indexer below, which would
             ' otherwise throw.
             If dictPageInfo Is Nothing OrElse dictPageInfo.ContainsKey(TabControl1.SelectedTab) = False Then
                 SaveDateTimePage()
             End If
-            strTextDatetime = dictPageInfo(TabControl1.SelectedTab).DateTime
-            Me.Label_date.Text = strTextDatetime
+            Me.Label_date.Text = dictPageInfo(TabControl1.SelectedTab).DateTime
         Catch ex As Exception
             DetectErrorMsg(System.Reflection.MethodInfo.GetCurrentMethod.DeclaringType.ToString() & ", " & System.Reflection.MethodBase.GetCurrentMethod.ToString, ex, "")
         End Try
@@ -461,16 +454,14 @@ Partial Public Class wcNews
 
     Public Sub CreateListView(ByVal Obj As clsNewTab)
         Try
-            Dim strparameter, BrokerFlag As String
+            Dim strparameter As String
 
             oTopicNews.SetValueStrTemp()
 
-            strparameter = ""
             strparameter = oTopicNews.GetParam
 
-            BrokerFlag = "TRUE"
             ' Example: parameter "X" is sent as "X|TRUE".
-            strparameter = strparameter & "|" & BrokerFlag
+            strparameter = strparameter & "|TRUE"
 
             ' Results arrive in ws_tab_ReturnValueCompleted, which re-enables the option, search
             ' and keyword controls disabled below.

@@ -16,13 +16,13 @@ Partial Public Class wcNews
             Dim HOTNEWS_STATUS_MASTER11 As String
             Dim HOTNEWS_STATUS_LEADER11 As String
             Dim HOTNEWS_STATUS_LEADER11_2 As String
-            Dim position As Integer
+            Dim iIconIdx As Integer
             Dim strData() As String
             Dim strPart() As String
-            Dim resultCurrenTime() As String
+            Dim arrNewsDateTime() As String
             Dim eachPart() As String
-            Dim symbol As String
-            Dim node As String
+            Dim strDisplayTime As String
+            Dim strSymbolLabel As String
             Dim source As String
             Dim lstrStockCode As String
             Dim bcolorMatch As Boolean
@@ -31,9 +31,9 @@ Partial Public Class wcNews
             HOTNEWS_STATUS_LEADER11 = "6900"
             HOTNEWS_STATUS_LEADER11_2 = "7300"
             Dim strNewsInFo As String
-            position = -1
+            iIconIdx = -1
             strNewsInFo = ""
-            node = ""
+            strSymbolLabel = ""
             source = ""
 
             ' The list and the tab caption are reset before parsing, so an empty or failed
@@ -93,49 +93,48 @@ Partial Public Class wcNews
                             Try
 
                                 If Trim(eachPart(2)) <> "" Then
-                                    resultCurrenTime = Split(eachPart(2), " ")
+                                    arrNewsDateTime = Split(eachPart(2), " ")
 
                                     Try
 
 
-                                        Dim arg1 As DateInterval = DateInterval.Day
                                         ' Implicit string-to-Date conversion; if it fails, the
                                         ' Catch falls back to showing only the time part.
-                                        Dim arg2 As Date = resultCurrenTime(0)
-                                        Dim arg3 As Date = CDate(Me.CurrentDate)
+                                        Dim dtNews As Date = arrNewsDateTime(0)
+                                        Dim dtCurrent As Date = CDate(Me.CurrentDate)
                                         ' Formatting to yyyy-MM-dd and parsing back drops the time
                                         ' of day, so DateDiff counts calendar days, not 24-hour
                                         ' spans.
-                                        Dim arg4 As Date = CDate(arg2.ToString("yyyy-MM-dd"))
-                                        Dim arg5 As Date = CDate(arg3.ToString("yyyy-MM-dd"))
-                                        Dim diffDay As Long = DateDiff(arg1, arg4, arg5)
+                                        Dim dtNewsDay As Date = CDate(dtNews.ToString("yyyy-MM-dd"))
+                                        Dim dtCurrentDay As Date = CDate(dtCurrent.ToString("yyyy-MM-dd"))
+                                        Dim diffDay As Long = DateDiff(DateInterval.Day, dtNewsDay, dtCurrentDay)
                                         ' Only a headline from an earlier day than CurrentDate
                                         ' carries its date: one day old shows as "dd/MM/yy
                                         ' HH:mm"-style date plus time, same day shows the time
                                         ' alone.
                                         If diffDay > 0 Then
-                                            symbol = CDate(resultCurrenTime(0)).ToString("dd/MM/yy") & " " & resultCurrenTime(1)
+                                            strDisplayTime = CDate(arrNewsDateTime(0)).ToString("dd/MM/yy") & " " & arrNewsDateTime(1)
                                         Else
-                                            symbol = resultCurrenTime(1)
+                                            strDisplayTime = arrNewsDateTime(1)
                                         End If
 
                                     Catch ex As Exception
-                                        symbol = resultCurrenTime(1)
+                                        strDisplayTime = arrNewsDateTime(1)
                                     End Try
-                                    position = -1
-                                    ' Field 10 is optional. Values 1, 2 and 3 map to positions 0,
+                                    iIconIdx = -1
+                                    ' Field 10 is optional. Values 1, 2 and 3 map to icons 0,
                                     ' 1 and 2, value 4 maps to 7, and anything else keeps -1.
                                     If (UBound(eachPart) > 9) Then
                                         Select Case Val(eachPart(10))
                                             Case 1
-                                                position = 0
+                                                iIconIdx = 0
                                             Case 2
-                                                position = 1
+                                                iIconIdx = 1
                                             Case 3
-                                                position = 2
+                                                iIconIdx = 2
                                             Case 4
                                                 If m_Multimedia <> Multimedia.without_multimedia Then
-                                                    position = 7
+                                                    iIconIdx = 7
                                                 Else
                                                     ' Only this record is skipped; the loop goes on
                                                     ' with the next one.
@@ -146,19 +145,19 @@ Partial Public Class wcNews
 
 
                                     ' A hot-news status code in field 5 overrides the field-10
-                                    ' position. The codes are tested in this order, so if several
+                                    ' icon. The codes are tested in this order, so if several
                                     ' appear, the first match wins.
                                     If InStr(eachPart(5), HOTNEWS_STATUS_AGENCY, CompareMethod.Text) > 0 Then
-                                        position = 3
+                                        iIconIdx = 3
 
                                     ElseIf InStr(eachPart(5), HOTNEWS_STATUS_MASTER11, CompareMethod.Text) > 0 Then
-                                        position = 4
+                                        iIconIdx = 4
 
                                     ElseIf InStr(eachPart(5), HOTNEWS_STATUS_LEADER11, CompareMethod.Text) > 0 Then
-                                        position = 6
+                                        iIconIdx = 6
 
                                     ElseIf InStr(eachPart(5), HOTNEWS_STATUS_LEADER11_2, CompareMethod.Text) > 0 Then
-                                        position = 8
+                                        iIconIdx = 8
                                     End If
 
                                     lstrStockCode = ""
@@ -168,13 +167,13 @@ Partial Public Class wcNews
 
                                     If eachPart(0) <> "" Then
                                         lstrStockCode = oEncryptDecrypt.Decode(eachPart(0))
-                                        node = "[ " & oEncryptDecrypt.Decode(eachPart(0)) & " ]"
+                                        strSymbolLabel = "[ " & oEncryptDecrypt.Decode(eachPart(0)) & " ]"
                                     Else
-                                        node = "[ - ]"
+                                        strSymbolLabel = "[ - ]"
                                     End If
 
 
-                                    strNewsInFo = symbol & "  " & source & "  " & node & "  " & eachPart(1)
+                                    strNewsInFo = strDisplayTime & "  " & source & "  " & strSymbolLabel & "  " & eachPart(1)
                                     thSymbol = ""
                                     replySymbol = ""
                                     retweetSymbol = ""
@@ -193,12 +192,12 @@ Partial Public Class wcNews
                                     End If
                                     ' First tag string: field 3;date part of field 2;field 7.
                                     ' Second: decoded stock;source;th;reply;retweet.
-                                    oListView.ListViewMakeRow(eachPart(5), PageActive.ListView, position, eachPart(3) & ";" & resultCurrenTime(0) & ";" & eachPart(7), lstrStockCode & ";" & source & ";" & thSymbol & ";" & replySymbol & ";" & retweetSymbol, New String() {strNewsInFo})
+                                    oListView.ListViewMakeRow(eachPart(5), PageActive.ListView, iIconIdx, eachPart(3) & ";" & arrNewsDateTime(0) & ";" & eachPart(7), lstrStockCode & ";" & source & ";" & thSymbol & ";" & replySymbol & ";" & retweetSymbol, New String() {strNewsInFo})
 
                                     bcolorMatch = False
-                                    ' Hot agency news (position 3) always takes m_HotNewsColor and
+                                    ' Hot agency news (icon 3) always takes m_HotNewsColor and
                                     ' skips sector, stock and type colouring.
-                                    If position = 3 Then
+                                    If iIconIdx = 3 Then
                                         oListView.ListViewMakeForeColor(PageActive.ListView, PageActive.ListView.Items.Count - 1, m_HotNewsColor)
                                     Else
                                         If eachPart(6) <> "" Then
@@ -237,8 +236,7 @@ Partial Public Class wcNews
                                                     Try
                                                         For Each itemNewsType As String In dictNewsTypeColor.Keys
                                                             If InStr(tempNewsType, itemNewsType, CompareMethod.Text) > 0 Then
-                                                                Dim tempColorNewsType As Color = ColorTranslator.FromHtml(dictNewsTypeColor(itemNewsType))
-                                                                oListView.ListViewMakeForeColor(PageActive.ListView, PageActive.ListView.Items.Count - 1, tempColorNewsType)
+                                                                oListView.ListViewMakeForeColor(PageActive.ListView, PageActive.ListView.Items.Count - 1, ColorTranslator.FromHtml(dictNewsTypeColor(itemNewsType)))
                                                                 Exit For
                                                             End If
                                                         Next
@@ -326,20 +324,18 @@ Partial Public Class wcNews
 
     Private Sub WebBrowser1_DocumentCompleted(ByVal sender As Object, ByVal e As System.Windows.Forms.WebBrowserDocumentCompletedEventArgs) Handles WebBrowser1.DocumentCompleted
 
-        Dim txt As String
-        Dim lower As String
+        Dim strPageText As String
         Try
 
             WebBrowser1.ScriptErrorsSuppressed = True
             Me.pnlLoading.Visible = False
             WebBrowser1.Dock = DockStyle.Fill
-            txt = WebBrowser1.DocumentText.Trim()
-            lower = txt.ToLower
+            strPageText = WebBrowser1.DocumentText.Trim().ToLower
 
             ' A page containing both "problem" and "certificate" is taken as a certificate error
             ' page. Counter values 0 to 5 still schedule a retry; after that, the manual refresh
             ' button is shown instead.
-            If InStr(lower, "problem", CompareMethod.Text) > 0 AndAlso InStr(lower, "certificate", CompareMethod.Text) > 0 Then
+            If InStr(strPageText, "problem", CompareMethod.Text) > 0 AndAlso InStr(strPageText, "certificate", CompareMethod.Text) > 0 Then
 
                 If intReloadStockInsightNumber <= 5 Then
                     intReloadStockInsightNumber += 1

@@ -16,9 +16,8 @@ Partial Public Class wcNews
             If LoadedBCS Then Exit Sub
 
 
-            Dim getConfig As String = ""
-            Dim ServiceSeparate As String = ""
-            Dim MyServiceSeparate() As String = Nothing
+            Dim strServiceList As String = ""
+            Dim arrService() As String = Nothing
 
 
             '/////////////////////////////////////////////////////////////////////////////////////'
@@ -46,17 +45,16 @@ Partial Public Class wcNews
             ' Hashtable and show as an empty name in "[ ]".
             Try
 
-                getConfig = ws.ReturnValue(m_KeyAuth, "067", "")
+                strServiceList = ws.ReturnValue(m_KeyAuth, "067", "")
 
-                If getConfig <> "" Then
-                    ServiceSeparate = getConfig
+                If strServiceList <> "" Then
                     ' Entries are separated by "|" and fields by ";". Field 0 is the service id
                     ' and field 2 is the display name.
-                    MyServiceSeparate = ServiceSeparate.Split("|")
-                    For i As Integer = 0 To MyServiceSeparate.Length - 1
+                    arrService = strServiceList.Split("|")
+                    For i As Integer = 0 To arrService.Length - 1
                         ' An entry with fewer than 3 fields throws. The empty catch then keeps
                         ' only the entries mapped before it.
-                        ListOfService(MyServiceSeparate(i).Split(";")(0)) = MyServiceSeparate(i).Split(";")(2)
+                        ListOfService(arrService(i).Split(";")(0)) = arrService(i).Split(";")(2)
                     Next
                 End If
             Catch ex As Exception
@@ -103,16 +101,12 @@ Partial Public Class wcNews
                 Dim mySerializer As XmlSerializer = New XmlSerializer(GetType(clsNewsIDList))
 
                 Using myFileStream As StreamReader = New StreamReader(strXMLPath & "\BCSMsg.xml")
-                    Dim myNewsReadID As clsNewsIDList = Nothing
-
                     oListOfReadMsg = New clsNewsIDList
 
                     'Call Deserialize method and cast to the object type
-                    myNewsReadID = CType(mySerializer.Deserialize(myFileStream), clsNewsIDList)
-
                     ' The deserialized list replaces the one created above, which stays when the
                     ' file does not read.
-                    oListOfReadMsg = myNewsReadID
+                    oListOfReadMsg = CType(mySerializer.Deserialize(myFileStream), clsNewsIDList)
 
                     'close stream file
                 End Using
@@ -129,8 +123,8 @@ Partial Public Class wcNews
     End Sub
 
     Private Sub GetWebServiceBrokerNews()
-        Dim customer As String = ""
-        Dim s As New StringBuilder
+        Dim strAccounts As String = ""
+        Dim sbAccounts As New StringBuilder
         Dim aid As String
         ' A request is sent only while FlagGetWs is True. It is cleared in Finally below and
         ' set again when the reply handler finishes.
@@ -141,20 +135,20 @@ Partial Public Class wcNews
             If oListAccountId IsNot Nothing Then
                 If oListAccountId.Count > 0 Then
                     For Each aid In oListAccountId
-                        s.Append(aid).Append(";")
+                        sbAccounts.Append(aid).Append(";")
                     Next
                 End If
             End If
 
-            customer = s.ToString.Trim
-            If customer <> "" Then
+            strAccounts = sbAccounts.ToString.Trim
+            If strAccounts <> "" Then
                 ' This drops the trailing ";". Account ids "A1","A2" build "A1;A2;", which becomes
-                ' "A1;A2". With no accounts, customer stays empty.
-                customer = Trim(customer.Substring(0, customer.Length - 1))
+                ' "A1;A2". With no accounts, strAccounts stays empty.
+                strAccounts = Trim(strAccounts.Substring(0, strAccounts.Length - 1))
             End If
 
             ' The request is "|"-separated, and the Boolean is written as "True" or "False".
-            ws.ReturnValueAsync(m_KeyAuth, "066", CustomerID & "|" & strShowRecord & "|" & bIsSupportTradeLineOrder & "|" & strUserId & "|" & customer)
+            ws.ReturnValueAsync(m_KeyAuth, "066", CustomerID & "|" & strShowRecord & "|" & bIsSupportTradeLineOrder & "|" & strUserId & "|" & strAccounts)
 
 
         Catch ex As Exception
@@ -271,7 +265,7 @@ Partial Public Class wcNews
         id = ""
         side = ""
         name = ""
-        Dim FormatDateTime As String
+        Dim strDisplayTime As String
         Try
 
             Me.lvBCSNews.SuspendLayout()
@@ -298,7 +292,7 @@ Partial Public Class wcNews
                             End If
                             myLVData2(1) = DecodeBCS(myLVData2(1)) '// Decode news
 
-                            FormatDateTime = ""
+                            strDisplayTime = ""
                             Try
                                 ' This counts whole days from the item date to CurrentDate, with
                                 ' times stripped. An item from the day before gives 1 and shows
@@ -306,23 +300,23 @@ Partial Public Class wcNews
                                 ' only "HH:mm".
                                 Select Case DateDiff(DateInterval.Day, CDate(CDate(myLVData2(2)).ToString("yyyy-MM-dd")), CDate(CDate(CurrentDate).ToString("yyyy-MM-dd")))
                                     Case Is > 0
-                                        FormatDateTime = CDate(myLVData2(2)).ToString("dd/MM/yy") & " " & CDate(myLVData2(2)).ToString("HH:mm")
+                                        strDisplayTime = CDate(myLVData2(2)).ToString("dd/MM/yy") & " " & CDate(myLVData2(2)).ToString("HH:mm")
                                     Case Else
-                                        FormatDateTime = CDate(myLVData2(2)).ToString("HH:mm")
+                                        strDisplayTime = CDate(myLVData2(2)).ToString("HH:mm")
                                 End Select
                             Catch ex As Exception
                                 ' If CurrentDate does not parse, only the time is shown. If the
                                 ' item date itself does not parse, this line throws again and the
                                 ' outer catch stops the loop.
-                                FormatDateTime = CDate(myLVData2(2)).ToString("HH:mm")
+                                strDisplayTime = CDate(myLVData2(2)).ToString("HH:mm")
                             End Try
                             ' The text before the first ";" is the read-tracking id, for example
                             ' "B42" from id 42. ListViewMakeRowBCS and the double-click handler
                             ' split on that ";". The row Tag holds the service name.
-                            Me.ListViewMakeRowBCS(Me.lvBCSNews, img_id, "B" & myLVData2(0) & ";" & CDate(myLVData2(2)).ToString("yyyy/MM/dd") & ";" & myLVData2(4), FormatDateTime & " [ " & ListOfService(myLVData2(6)) & " ]" & " " & myLVData2(1)).Tag = (ListOfService(myLVData2(6)))
+                            Me.ListViewMakeRowBCS(Me.lvBCSNews, img_id, "B" & myLVData2(0) & ";" & CDate(myLVData2(2)).ToString("yyyy/MM/dd") & ";" & myLVData2(4), strDisplayTime & " [ " & ListOfService(myLVData2(6)) & " ]" & " " & myLVData2(1)).Tag = (ListOfService(myLVData2(6)))
                             Dim item As New NewsBarTradeLineItem
 
-                            name = FormatDateTime & " [ " & ListOfService(myLVData2(6)) & " ]" & " " & DecodeBCS(myLVData2(1))
+                            name = strDisplayTime & " [ " & ListOfService(myLVData2(6)) & " ]" & " " & DecodeBCS(myLVData2(1))
                             id = "B" + myLVData2(0)
                             timestamp = myLVData2(2)
                             service_id = myLVData2(6)
@@ -372,19 +366,6 @@ Partial Public Class wcNews
                                 .broker_id = broker_id
                                 .account_id = account_id
                             End With
-                            Dim strformat_date As String = ""
-
-                            Try
-                                Select Case DateDiff(DateInterval.Day, CDate(CDate(timestamp).ToString("yyyy-MM-dd")), CDate(CDate(CurrentDate).ToString("yyyy-MM-dd")))
-                                    Case Is > 0
-                                        strformat_date = CDate(timestamp).ToString("dd/MM/yy") & " " & CDate(timestamp).ToString("HH:mm")
-                                    Case Else
-                                        strformat_date = CDate(timestamp).ToString("HH:mm")
-                                End Select
-                            Catch ex As Exception
-                                If IsDate(timestamp) Then strformat_date = CDate(timestamp).ToString("HH:mm")
-                            End Try
-
                             ' The title ends with ";", so splitting on ";" yields the whole
                             ' "TRADE_LINE_ORDER_<id>" as the read id. The Tag holds the full item
                             ' object.
@@ -411,11 +392,7 @@ Partial Public Class wcNews
             Else
                 lvi = lvw.Items.Insert(0, item_title, image_index)
             End If
-            If TypeOf (oitem) Is String Then
-                lvi.Tag = CType(oitem, String)
-            Else
-                lvi.Tag = oitem
-            End If
+            lvi.Tag = oitem
 
             lvi.SubItems.Add(subitem_titles)
         Catch ex As Exception
