@@ -17,8 +17,7 @@ Partial Public Class wcNews
     Private Sub lvBCSNews_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles lvBCSNews.KeyPress
         Try
             Dim strNewsID As String = ""
-            Dim tmpNewsID As New clsNewsID
-            tmpNewsID = Nothing
+            Dim tmpNewsID As clsNewsID = Nothing
             ' Only Enter (character code 13) acts, and only on the first selected row.
             If Asc(e.KeyChar) = 13 AndAlso lvBCSNews.SelectedItems.Count > 0 AndAlso Not lvBCSNews.SelectedItems(0).Text = "" Then
                 ' Row text starts with the key followed by ";", such as "B<id>;<datetime>;<lang>"
@@ -49,7 +48,7 @@ Partial Public Class wcNews
         End Try
     End Sub
 
-    Private Sub lvTradLine_KeyPress(sender As Object, e As KeyPressEventArgs) Handles lvTradeLineOrderLog.KeyPress
+    Private Sub lvTradeLineOrderLog_KeyPress(sender As Object, e As KeyPressEventArgs) Handles lvTradeLineOrderLog.KeyPress
         Try
             Dim newsID As String = ""
             Dim tmpNewsID As clsNewsID = Nothing
@@ -79,8 +78,7 @@ Partial Public Class wcNews
         ' Only the columns after the first are owner-drawn. The first column keeps default
         ' drawing.
         If e.Item.SubItems.Item(0) IsNot e.SubItem Then
-            ' Assigning Nothing to a Boolean sets it to False.
-            e.DrawDefault = Nothing
+            e.DrawDefault = False
             e.DrawBackground()
             If Me.lvBCSNews.Focused = True AndAlso e.Item.Selected = True Then
                 e.Graphics.FillRectangle(New System.Drawing.SolidBrush(Me.HighLightColor), e.SubItem.Bounds)
@@ -146,19 +144,19 @@ Partial Public Class wcNews
         End Try
     End Sub
     ''' <summary>
-    ''' Parameters arrive as (y, x), so the result is newest first. For example, 10:00 sorts before
+    ''' Newest first: y's time is compared with x's. For example, 10:00 sorts before
     ''' 09:00 on the same day. Items whose timestamp does not parse sort before all dated ones.
     ''' </summary>
-    Private Function SortNewsBcsByTimestampDesc(ByVal y As NewsBarTradeLineItem, ByVal x As NewsBarTradeLineItem) As Integer
+    Private Function SortNewsBcsByTimestampDesc(ByVal x As NewsBarTradeLineItem, ByVal y As NewsBarTradeLineItem) As Integer
         Dim tsX As DateTime = Nothing
         Dim tsY As DateTime = Nothing
-        If IsDate(y.timestamp) Then
-            tsX = DateTime.Parse(y.timestamp)
+        If IsDate(x.timestamp) Then
+            tsX = DateTime.Parse(x.timestamp)
         Else
             tsX = Nothing
         End If
-        If IsDate(x.timestamp) Then
-            tsY = DateTime.Parse(x.timestamp)
+        If IsDate(y.timestamp) Then
+            tsY = DateTime.Parse(y.timestamp)
         Else
             tsY = Nothing
         End If
@@ -178,31 +176,16 @@ Partial Public Class wcNews
         End If
 
         ' Ties, including two unparsed timestamps, fall back to a descending string compare.
-        Return x.timestamp.CompareTo(y.timestamp)
+        Return y.timestamp.CompareTo(x.timestamp)
     End Function
     Private Sub InitializeTradeLineOrderMessageProcess()
         Try
             lvTradeLineOrderLog.SuspendLayout()
             lvTradeLineOrderLog.Items.Clear()
-            Dim iImageIndex As Integer = 0
-            Dim strTimeFormat As String = ""
             For Each item As NewsBarTradeLineItem In oListOfMsgs
-                iImageIndex = item.img_idx
-                strTimeFormat = ""
-                Try
-                    ' An item from a day before CurrentDate shows "dd/MM/yy HH:mm"; one from the
-                    ' same day shows "HH:mm".
-                    If (DateDiff(DateInterval.Day, CDate(CDate(item.timestamp).ToString("yyyy-MM-dd")), CDate(CDate(CurrentDate).ToString("yyyy-MM-dd"))) > 0) Then
-                        strTimeFormat = CDate(item.timestamp).ToString("dd/MM/yy") & " " & CDate(item.timestamp).ToString("HH:mm")
-                    Else
-                        strTimeFormat = CDate(item.timestamp).ToString("HH:mm")
-                    End If
-                Catch ex As Exception
-                    If IsDate(item.timestamp) Then strTimeFormat = CDate(item.timestamp).ToString("HH:mm")
-                End Try
                 ' The key "TRADE_LINE_ORDER_<id>;" ends with ";" so the KeyPress split returns the
                 ' prefix plus the id.
-                ListViewMakeRowBCS(lvTradeLineOrderLog, iImageIndex, "TRADE_LINE_ORDER_" & item.id & ";", {item.title}).Tag = item
+                ListViewMakeRowBCS(lvTradeLineOrderLog, item.img_idx, "TRADE_LINE_ORDER_" & item.id & ";", {item.title}).Tag = item
             Next
             If lvTradeLineOrderLog.Items.Count = 0 Then
                 ' With no orders, a single placeholder row is shown.
@@ -221,7 +204,6 @@ Partial Public Class wcNews
     Public Function InitializeTradeLineOrderTitle(ByRef oitem As NewsBarTradeLineItem) As NewsBarTradeLineItem
         Dim strSide As String = ""
         Dim strTitle As String = ""
-        Dim strTimeFormat As String = ""
         Try
             If oitem.side = "B" Then
                 strSide = "BUY"
@@ -231,15 +213,6 @@ Partial Public Class wcNews
             ' A status missing from dictTradeLineStatus gets a fixed message instead of a
             ' template.
             If dictTradeLineStatus.ContainsKey(oitem.status) Then
-                Try
-                    If (DateDiff(DateInterval.Day, CDate(CDate(oitem.timestamp).ToString("yyyy-MM-dd")), CDate(CDate(CurrentDate).ToString("yyyy-MM-dd"))) > 0) Then
-                        strTimeFormat = CDate(oitem.timestamp).ToString("dd/MM/yy") & " " & CDate(oitem.timestamp).ToString("HH:mm")
-                    Else
-                        strTimeFormat = CDate(oitem.timestamp).ToString("HH:mm")
-                    End If
-                Catch ex As Exception
-                    If IsDate(oitem.timestamp) Then strTimeFormat = CDate(oitem.timestamp).ToString("HH:mm")
-                End Try
                 strTitle = dictTradeLineStatus(oitem.status).cmd
                 strTitle = strTitle.Replace("{$SIDE}", strSide)
                 strTitle = strTitle.Replace("{$SYMBOL}", oitem.symbol)
@@ -267,7 +240,7 @@ Partial Public Class wcNews
         End Try
     End Sub
     Private Sub AddTradeLineOrderProcess(ByVal oitem As NewsBarTradeLineItem)
-        Dim itemSenderIndex As Integer = -1
+        Dim iImageIndex As Integer = -1
         Dim uniqueName As String = ""
         Dim strTitle As String = ""
         Try
@@ -277,7 +250,7 @@ Partial Public Class wcNews
             ' When flashing, a System.Timers.Timer raises Elapsed on a thread-pool thread every
             ' m_FlashInterval milliseconds. The timer is held only by its handler.
             If m_Flash Then
-                liItem = ListViewDataIn(lvTradeLineOrderLog, itemSenderIndex, uniqueName, strTitle, oitem)
+                liItem = ListViewDataIn(lvTradeLineOrderLog, iImageIndex, uniqueName, strTitle, oitem)
                 liItem.BackColor = m_BgColor
                 Dim objFlash As New clsFlashActive(liItem, BgColor, FlashColor)
                 Dim objTimer As New System.Timers.Timer
@@ -286,7 +259,7 @@ Partial Public Class wcNews
                 objTimer.Enabled = True
             Else
                 ' The row Tag ends up as the order item, not the key passed in.
-                ListViewDataIn(lvTradeLineOrderLog, itemSenderIndex, uniqueName, strTitle, uniqueName).Tag = oitem
+                ListViewDataIn(lvTradeLineOrderLog, iImageIndex, uniqueName, strTitle, uniqueName).Tag = oitem
             End If
             lvTradeLineOrderLog.ResumeLayout(True)
         Catch ex As Exception
@@ -340,24 +313,19 @@ Partial Public Class wcNews
 
                     lvBCSNews.SuspendLayout()
 
-                    Dim uniqueKey As String = ""
                     Dim oItem As New NewsBarTradeLineItem
                     Dim strService = oListOfServiceCode.Replace(";", "")
-                    Dim strTitle As String = ""
                     Dim strTimestamp As String = ""
-                    ' The "B" prefix matches the key at the start of the row text and the row tag.
-                    uniqueKey = "B" & oNewsID
-                    strTitle = oNewsHeader
                     strTimestamp = oDateTimeNews
                     ' A parseable timestamp is normalised to "yyyy-MM-dd HH:mm:ss"; otherwise the
                     ' raw value is kept.
                     If strTimestamp <> "" AndAlso IsDate(strTimestamp) Then
-                        Dim tmp = CDate(strTimestamp)
-                        strTimestamp = tmp.ToString("yyyy-MM-dd HH:mm:ss")
+                        strTimestamp = CDate(strTimestamp).ToString("yyyy-MM-dd HH:mm:ss")
                     End If
                     With oItem
-                        .id = uniqueKey
-                        .title = strTitle
+                        ' The "B" prefix matches the key at the start of the row text and the row tag.
+                        .id = "B" & oNewsID
+                        .title = oNewsHeader
                         .lang = strLang
                         .service_id = strService
                         .timestamp = strTimestamp
@@ -395,7 +363,7 @@ Partial Public Class wcNews
 
 #Region "Form"
 
-    Private Sub lvTradLineOrderLog_MouseDown(sender As Object, e As MouseEventArgs) Handles lvTradeLineOrderLog.MouseDown
+    Private Sub lvTradeLineOrderLog_MouseDown(sender As Object, e As MouseEventArgs) Handles lvTradeLineOrderLog.MouseDown
         Try
             RaiseEvent Activeted()
         Catch ex As Exception
