@@ -26,7 +26,7 @@ Public Module NewsHost
         For Each oEvent As EventInfo In GetType(wcNews).GetEvents(BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.DeclaredOnly)
             Dim arrParam = oEvent.EventHandlerType.GetMethod("Invoke").GetParameters().Select(Function(p) Expression.Parameter(p.ParameterType, p.Name)).ToArray()
             Dim oBody = Expression.Call(GetType(NewsHost).GetMethod("PrintEvent"), Expression.Constant(oEvent.Name),
-                Expression.NewArrayInit(GetType(Object), arrParam.Select(Function(p) CType(Expression.Convert(p, GetType(Object)), Expression))))
+                Expression.NewArrayInit(GetType(Object), arrParam.Select(Function(p) Expression.Convert(p, GetType(Object)))))
             oEvent.AddEventHandler(oNews, Expression.Lambda(oEvent.EventHandlerType, oBody, arrParam).Compile())
         Next
         AddHandler oNews.saveMsgBCS, Sub(oReadMsg As clsNewsIDList) oReadMsg.Save(oNews.XMLPath)

@@ -5,11 +5,11 @@ Imports System.IO
 ''' </summary>
 Public Class BrokerTests
     Private oLog As New List(Of String)
-    Private strXml As String = Path.Combine(Path.GetTempPath(), "bcs-" & Guid.NewGuid().ToString("N"))
+    Private strXmlPath As String = Path.Combine(Path.GetTempPath(), "bcs-" & Guid.NewGuid().ToString("N"))
 
     Private Function NewBroker(Optional ByVal strUrl As String = Nothing) As wcNews
         Dim oNews As wcNews = NewNews(oLog, Sub(n)
-                                               n.XMLPath = strXml
+                                               n.XMLPath = strXmlPath
                                                n.CustomerID = "12"
                                                n.UserId = "user12"
                                                n.IsSupportBCS = True
@@ -33,7 +33,7 @@ Public Class BrokerTests
         Assert.All(Rows(lv), Sub(r) Assert.Matches("^(\d\d/\d\d/\d\d )?\d\d:\d\d \[ [^\]]+ \] .+", r))
         Assert.Contains(Run(Function() lv.Items.Cast(Of ListViewItem).Select(Function(i) i.ImageIndex).ToList()), Function(i) i = 9)
         Assert.All(Run(Function() lv.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(0).Tag).ToList()), Sub(t) Assert.Equal("0", t))
-        Assert.True(File.Exists(Path.Combine(strXml, "BCSMsg.xml")))
+        Assert.True(File.Exists(Path.Combine(strXmlPath, "BCSMsg.xml")))
     End Sub
 
     <Fact>
@@ -86,14 +86,14 @@ Public Class BrokerTests
     <Fact>
     Public Sub OpeningABrokerMessageMarksItReadAcrossARestart()
         Dim oNews As wcNews = NewBroker()
-        AddHandler oNews.saveMsgBCS, Sub(oRead) oRead.Save(strXml)
+        AddHandler oNews.saveMsgBCS, Sub(oRead) oRead.Save(strXmlPath)
         Dim lv As ListView = Find(Of ListView)(oNews, "lvBCSNews")
         Assert.True(WaitFor(Function() lv.Items.Count = 10))
         Dim strKey As String = Run(Function()
                                        Find(Of TabControl)(oNews, "TabControl1").SelectedTab = Find(Of TabPage)(oNews, "tpBCSNews")
                                        lv.Items(0).Selected = True
                                        Raise(lv, "OnDoubleClick", EventArgs.Empty)
-                                       Raise(lv, "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
+                                       Raise(lv, "OnKeyPress", New KeyPressEventArgs(ControlChars.Cr))
                                        Return lv.Items(0).Text.Split(";"c)(0)
                                    End Function)
         Assert.Equal(1, Count(oLog, "saveMsgBCS("))
@@ -112,7 +112,7 @@ Public Class BrokerTests
         Dim oNews As wcNews = NewNews(oLog, Sub(n)
                                                n.IsSupportTradLineOrderLog = True
                                                n.IsSupportBCS = True
-                                               n.XMLPath = strXml
+                                               n.XMLPath = strXmlPath
                                                n.Flash = False
                                                n.dictTradeLineStatus("M") = New GetTradeLineStatusItem With {.cmd = "{$SIDE} {$SYMBOL} matched at {$TIMESTAMP}"}
                                            End Sub)
@@ -130,8 +130,8 @@ Public Class BrokerTests
                       "NOT FOUND MASTER DATA TRADE LINE ORDER STATUS !", "BUY PTT matched at " & Now.ToString("dd/MM/yyyy") & " 09:00:00"}, Rows(lv))
         Run(Sub()
                 lv.Items(0).Selected = True
-                Raise(lv, "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
+                Raise(lv, "OnKeyPress", New KeyPressEventArgs(ControlChars.Cr))
             End Sub)
-        Assert.Contains("<NewsID>TRADE_LINE_ORDER_4</NewsID>", File.ReadAllText(Path.Combine(strXml, "BCSMsg.xml")))
+        Assert.Contains("<NewsID>TRADE_LINE_ORDER_4</NewsID>", File.ReadAllText(Path.Combine(strXmlPath, "BCSMsg.xml")))
     End Sub
 End Class

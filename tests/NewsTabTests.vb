@@ -112,7 +112,7 @@ Public Class NewsTabTests
                 Dim oItem As ListViewItem = lv.Items.Cast(Of ListViewItem).First(Function(i) i.SubItems(1).Text.Contains("[ PTT ]"))
                 oItem.Selected = True
                 Raise(lv, "OnDoubleClick", EventArgs.Empty)
-                Raise(lv, "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
+                Raise(lv, "OnKeyPress", New KeyPressEventArgs(ControlChars.Cr))
                 Dim p As Point = oItem.Bounds.Location + New Size(5, 3)
                 Raise(lv, "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, p.X, p.Y, 0))
                 Raise(lv, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, p.X, p.Y, 0))

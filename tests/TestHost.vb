@@ -103,8 +103,8 @@ Public Module TestHost
                        Dim oNews As New wcNews With {.Dock = DockStyle.Fill, .URL = strUrl, .UserId = "u1"}
                        For Each oEvent As EventInfo In GetType(wcNews).GetEvents(BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.DeclaredOnly)
                            Dim arrParam = oEvent.EventHandlerType.GetMethod("Invoke").GetParameters().Select(Function(p) Expression.Parameter(p.ParameterType, p.Name)).ToArray()
-                           Dim oBody = Expression.Call(Expression.Constant(New EventLog With {.oLog = oLog, .strName = oEvent.Name}), GetType(EventLog).GetMethod("Add"),
-                               Expression.NewArrayInit(GetType(Object), arrParam.Select(Function(p) CType(Expression.Convert(p, GetType(Object)), Expression))))
+                           Dim oBody = Expression.Call(Expression.Constant(New EventRecorder With {.oLog = oLog, .strName = oEvent.Name}), GetType(EventRecorder).GetMethod("Add"),
+                               Expression.NewArrayInit(GetType(Object), arrParam.Select(Function(p) Expression.Convert(p, GetType(Object)))))
                            oEvent.AddEventHandler(oNews, Expression.Lambda(oEvent.EventHandlerType, oBody, arrParam).Compile())
                        Next
                        If oSetup IsNot Nothing Then oSetup(oNews)
@@ -115,7 +115,7 @@ Public Module TestHost
                    End Function)
     End Function
 
-    Public Class EventLog
+    Public Class EventRecorder
         Public oLog As List(Of String)
         Public strName As String
         Public Sub Add(ByVal arrArgs As Object())

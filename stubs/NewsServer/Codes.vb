@@ -140,7 +140,7 @@ Module Codes
         Next
 
         Dim oSorted As List(Of KeyValuePair(Of DateTime, String())) = oMatches.OrderByDescending(Function(p) p.Key).ToList()
-        Dim iTotalPages As Integer = Math.Max(1, CInt(Math.Ceiling(oSorted.Count / CDbl(iPageSize))))
+        Dim iTotalPages As Integer = Math.Max(1, CInt(Math.Ceiling(oSorted.Count / iPageSize)))
         Dim oEncoder As New EncryptCharacter()
         Dim oRows As New List(Of String)
         For Each oPair As KeyValuePair(Of DateTime, String()) In oSorted.Skip((iPage - 1) * iPageSize).Take(iPageSize)
