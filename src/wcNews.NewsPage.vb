@@ -515,7 +515,7 @@ Partial Public Class wcNews
                     strNewsType = TmpListView.SelectedItems(0).SubItems(2).Text
 
                     If strNewsType <> "" Then
-                        ' A line containing the not-read marker in brackets is opened without a
+                        ' A news type containing the not-read marker in brackets is opened without a
                         ' popup.
                         If InStr(strNewsType, "(" & strFixNotReadNews & ")", CompareMethod.Text) > 0 Then
                             bPopup = False

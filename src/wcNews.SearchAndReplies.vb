@@ -114,13 +114,13 @@ Partial Public Class wcNews
                     Dim bPopup As Boolean = True
 
                     Dim strNewsType As String = ListV.SelectedItems(0).SubItems(2).Text
-                    ' A row whose read column contains the not-read marker in brackets is raised
+                    ' A row whose news type contains the not-read marker in brackets is raised
                     ' with bPopup set to False.
                     If strNewsType <> "" AndAlso InStr(strNewsType, "(" & strFixNotReadNews & ")", CompareMethod.Text) > 0 Then bPopup = False
                     Dim strSign As String = "", strTicker As String = "", strCode As String = ""
 
-                    ' The tag holds ";"-separated fields. Field 0 is the first path, field 1 goes
-                    ' to the handler, and fields 2 to 4 (time/date, topic, ticker) are optional. A
+                    ' The tag holds ";"-separated fields. Field 0 is the symbol, field 1 the
+                    ' source, and fields 2 to 4 (sign, ticker, code) are optional. A
                     ' tag with fewer than two fields throws at the raise below, and the catch
                     ' reports it.
                     Dim arrTag() As String = Split(ListV.SelectedItems(0).Tag.ToString, ";", -1, CompareMethod.Text)
